@@ -1,0 +1,21 @@
+Partial Class FontComboBox
+    Inherits System.Windows.Forms.ComboBox
+
+    ' Component Designer defined variables.
+    Private components As System.ComponentModel.IContainer
+
+    'Component overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+    End Sub
+End Class
