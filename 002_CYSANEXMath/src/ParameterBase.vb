@@ -88,7 +88,7 @@ Public MustInherit Class ParameterBase : Inherits SerializableBlock
         End Set
     End Property
 
-    Public Overridable Property BriefDescription() As String
+    Public Overridable Property BriefDescription() As String Implements Core.IDescribible.BriefDescription
 
         Get
             Return intSpaceDec.BriefDescription

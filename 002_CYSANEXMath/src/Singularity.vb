@@ -405,6 +405,14 @@ Public Class Singularity : Inherits Parameter : Implements ICloneable
 
     End Sub
 
+    Public Sub New(ByVal Real As Single, ByVal Imaginary As Single)
+        Me.New(New ComplexUndefinied(Real, Imaginary))
+    End Sub
+
+    Public Sub New(ByVal Real As Single, ByVal Imaginary As Single, ByVal order As Integer, ByVal IsPole As Boolean)
+        Me.New(New ComplexUndefinied(Real, Imaginary), order, IsPole)
+    End Sub
+
 #End Region
 
 #Region "Serializable"

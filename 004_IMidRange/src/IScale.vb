@@ -48,7 +48,7 @@ Public Interface IScaleInfo
 End Interface
 
 Public Interface IScale
-    Inherits IScaleBasic, IScaleCalc, IScaleScreen, IScaleInfo
+    Inherits IScaleBase, IScaleCalc, IScaleScreen, IScaleInfo
     ''' <summary>
     ''' Max again comes before Min, for both data and screen bounds.
     ''' </summary>

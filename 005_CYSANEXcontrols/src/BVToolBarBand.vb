@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Drawing.Bitmap
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
-Imports CYSANEX.Core.Identificable
+Imports CYSANEX.Core.Counter
 Imports BVMath
 Imports System.ComponentModel
 

@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Imports System.ComponentModel
 Imports System.Drawing.Imaging
 Imports BVMath
-Imports CYSANEX.Core.Identificable
+Imports CYSANEX.Core.Counter
 Imports CYSANEX.Core
 
 <Designer("BVToolBarButtonDesigner")> _
@@ -31,7 +31,7 @@ Partial Public Class BVToolBarButton
     ''' Shared by all buttons. Index returns intIdint, which the parameterless constructor also
     ''' appends to the default name.
     ''' </summary>
-    Protected Shared intId As Identificable
+    Protected Shared intId As Counter
     Protected intIdint As Integer
 
     Public Sub New()

@@ -20,7 +20,7 @@ Imports System.Collections
 
     Private tlbar As BVToolbar
     Private Alist As ArrayList
-    Private TEnum As BVToolBarEnumerator
+    Private TEnum As ArrayListEnumerator
 #End Region
 
 #Region "Events definition"
@@ -34,7 +34,7 @@ Imports System.Collections
         tlbar = owner
         Alist = New ArrayList
         ' The enumerator is built on Alist, so the list must exist first.
-        TEnum = New BVToolBarEnumerator(Alist)
+        TEnum = New ArrayListEnumerator(Alist)
     End Sub
 
 #End Region

@@ -8,6 +8,12 @@ Public Class MessageEventArgs
         Warning
         [Error]
         Excepcion
+        ' Other names of the same four kinds.
+        Exception = Excepcion
+        Err = [Error]
+        Information = Info
+        Alarm = Warning
+        Advice = Warning
     End Enum
     ''' <summary>
     ''' Describe el tipo de mensaje recibido

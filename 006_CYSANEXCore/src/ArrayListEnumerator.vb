@@ -5,7 +5,7 @@ Imports System.Collections
 ''' rather than throwing.
 ''' </summary>
 <CLSCompliant(True)> _
-Public Class BVToolBarEnumerator
+Public Class ArrayListEnumerator
     Implements System.Collections.IEnumerator
     Private Alist As ArrayList
     Private intCurrent As Integer
