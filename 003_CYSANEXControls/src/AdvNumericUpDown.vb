@@ -45,7 +45,7 @@ Public Class AdvNumericUpDown
         Max = 100
         IntIncrement = 1
         intValue = 10
-        intStepType = CYSANEX.Math.TypeOfIncrement.LinealPositivo
+        intStepType = CYSANEX.Math.TypeOfIncrement.Linear
         Min2SignChange = 0.1
         Cyclic = False
         EnableMessages = False
@@ -85,7 +85,7 @@ Public Class AdvNumericUpDown
         End Set
     End Property
     Protected Sub ValueToText(ByVal value As Single)
-        Text = BVStrMath.Multiplos(value, 5, BVStrMath.TypeOfDecimales.Significativos)
+        Text = BVStrMath.Multiplos(value, 5, BVStrMath.TypeOfDecimales.TCifrasSignificativas)
     End Sub
     <Description("Gets/sets the type of Increment.")> _
     Public Property StepType() As CYSANEX.Math.TypeOfIncrement
@@ -98,7 +98,7 @@ Public Class AdvNumericUpDown
     End Property
     Public Property MinValToSignChange() As String
         Get
-            Return BVStrMath.Multiplos(Min2SignChange, 4, BVStrMath.TypeOfDecimales.Significativos)
+            Return BVStrMath.Multiplos(Min2SignChange, 4, BVStrMath.TypeOfDecimales.TCifrasSignificativas)
         End Get
         Set(ByVal Value As String)
             ' A parse error leaves Min2SignChange unchanged and sets Result to EParseError.
@@ -119,7 +119,7 @@ Public Class AdvNumericUpDown
     End Property
     Public Property Minimum() As String
         Get
-            Return BVStrMath.Multiplos(Min, 2, BVStrMath.TypeOfDecimales.Significativos)
+            Return BVStrMath.Multiplos(Min, 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas)
         End Get
         Set(ByVal Value As String)
             ' Neither Minimum nor Maximum re-checks the current value. It keeps its old value
@@ -140,7 +140,7 @@ Public Class AdvNumericUpDown
     End Property
     Public Property Maximum() As String
         Get
-            Return BVStrMath.Multiplos(Max, 2, BVStrMath.TypeOfDecimales.Significativos)
+            Return BVStrMath.Multiplos(Max, 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas)
         End Get
         Set(ByVal Value As String)
             valTmp = BVStrMath.DecodeMultiplos(Value)
@@ -156,7 +156,7 @@ Public Class AdvNumericUpDown
     End Property
     Public Property Increment() As String
         Get
-            Return BVStrMath.Multiplos(IntIncrement, 2, BVStrMath.TypeOfDecimales.Significativos)
+            Return BVStrMath.Multiplos(IntIncrement, 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas)
         End Get
         Set(ByVal Value As String)
             valTmp = BVStrMath.DecodeMultiplos(Value)
@@ -230,23 +230,23 @@ Public Class AdvNumericUpDown
 
         Select Case intStepType
 
-            Case CYSANEX.Math.TypeOfIncrement.LinealPositivo
+            Case CYSANEX.Math.TypeOfIncrement.Linear
                 ' Linear mode: 10 with Increment 1 gives 9.
                 valor = intValue - IntIncrement
 
-            Case CYSANEX.Math.TypeOfIncrement.UpDown45
+            Case CYSANEX.Math.TypeOfIncrement.Degrees45
                 valor = BVStepUtil.UpDown45Degrees(intValue, False)
 
-            Case CYSANEX.Math.TypeOfIncrement.NegToFromPosExp
+            Case CYSANEX.Math.TypeOfIncrement.Exponential
                 valor = BVStepUtil.IncPosToFromNegExp(intValue, False, Min2SignChange)
 
             Case CYSANEX.Math.TypeOfIncrement.SameOrder
                 valor = BVStepUtil.IncSameOrder(intValue, False, False)
 
-            Case CYSANEX.Math.TypeOfIncrement.NegToFromPos2
+            Case CYSANEX.Math.TypeOfIncrement.LowExponential
                 valor = BVStepUtil.IncPosToFromNegLowExp(intValue, False, Min2SignChange)
 
-            Case CYSANEX.Math.TypeOfIncrement.PosIntPowOf2
+            Case CYSANEX.Math.TypeOfIncrement.PowerOf2
                 valor = BVStepUtil.GetPowerOf2(intValue, False)
 
         End Select
@@ -259,22 +259,22 @@ Public Class AdvNumericUpDown
 
         Select Case intStepType
 
-            Case CYSANEX.Math.TypeOfIncrement.LinealPositivo
+            Case CYSANEX.Math.TypeOfIncrement.Linear
                 valor = intValue + IntIncrement
 
-            Case CYSANEX.Math.TypeOfIncrement.UpDown45
+            Case CYSANEX.Math.TypeOfIncrement.Degrees45
                 valor = BVStepUtil.UpDown45Degrees(intValue, True)
 
-            Case CYSANEX.Math.TypeOfIncrement.NegToFromPosExp
+            Case CYSANEX.Math.TypeOfIncrement.Exponential
                 valor = BVStepUtil.IncPosToFromNegExp(intValue, True, Min2SignChange)
 
             Case CYSANEX.Math.TypeOfIncrement.SameOrder
                 valor = BVStepUtil.IncSameOrder(intValue, True, False)
 
-            Case CYSANEX.Math.TypeOfIncrement.NegToFromPos2
+            Case CYSANEX.Math.TypeOfIncrement.LowExponential
                 valor = BVStepUtil.IncPosToFromNegLowExp(intValue, True, Min2SignChange)
 
-            Case CYSANEX.Math.TypeOfIncrement.PosIntPowOf2
+            Case CYSANEX.Math.TypeOfIncrement.PowerOf2
                 valor = BVStepUtil.GetPowerOf2(intValue, True)
 
         End Select

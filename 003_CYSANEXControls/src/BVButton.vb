@@ -57,6 +57,10 @@ Public Class BVButton
     Protected intToolTipTex As String
     Protected intbrush As SolidBrush
     Protected intBtnState As ButtonState
+    Protected intButtonStyle As EButtonStyle
+    Protected intPushed As Boolean
+    Protected intPushedIcon As Image
+    Protected WithEvents intHost As Control
 #End Region
 
 #Region "métodos constructores"
@@ -88,6 +92,20 @@ Public Class BVButton
             Me.intStyle = BtnStyle.Close
         End If
 
+        Me.Initialize()
+    End Sub
+
+    ''' <summary>
+    ''' A button that its host paints, by forwarding its Paint to Redraw, and clicks, through its
+    ''' own mouse clicks at the button's place. Image shows while not pushed, PushedImage while
+    ''' pushed.
+    ''' </summary>
+    Public Sub New(ByVal Host As Control, ByVal Location As Point, ByVal Image As Bitmap, ByVal PushedImage As Bitmap)
+        MyBase.New()
+        Me.intHost = Host
+        Me.intIcon = Image
+        Me.intPushedIcon = PushedImage
+        Me.Bounds = New Rectangle(Location, Image.Size)
         Me.Initialize()
     End Sub
 
@@ -129,6 +147,30 @@ Public Class BVButton
         Set(ByVal Value As ButtonState)
             Me.intBtnState = Value
             Me.Refresh()
+        End Set
+    End Property
+    Public Property ButtonStyle() As EButtonStyle
+        Get
+            Return Me.intButtonStyle
+        End Get
+        Set(ByVal Value As EButtonStyle)
+            Me.intButtonStyle = Value
+        End Set
+    End Property
+    ''' <summary>
+    ''' The icon and the pushed image change places, so the icon shows the current state.
+    ''' </summary>
+    Public Property Pushed() As Boolean
+        Get
+            Return Me.intPushed
+        End Get
+        Set(ByVal Value As Boolean)
+            If Me.intPushed <> Value Then
+                Me.intPushed = Value
+                Dim img As Image = Me.intIcon
+                Me.intIcon = Me.intPushedIcon
+                Me.intPushedIcon = img
+            End If
         End Set
     End Property
     Public Property ToolTipTex() As String
@@ -179,7 +221,7 @@ Public Class BVButton
     End Sub
 
 
-    Public Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs)
+    Public Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs) Implements IGraphicsBase.Redraw
         Dim tmpI As Integer
         Dim tmpP As Point
 
@@ -224,9 +266,29 @@ Public Class BVButton
         Me.Refresh()
     End Sub
 
-    Public Overrides Sub Refresh()
+    ''' <summary>
+    ''' A click of the host on this button flips a toggle, repaints the button there and raises
+    ''' Click.
+    ''' </summary>
+    Protected Sub On_HostMouseClick(ByVal sender As Object, ByVal m As MouseEventArgs) Handles intHost.MouseClick
+        If Me.Bounds.Contains(m.Location) Then
+            If Me.intButtonStyle = EButtonStyle.BVToggle Then Me.Pushed = Not Me.Pushed
+            Me.intHost.Invalidate(Me.Bounds)
+            Me.OnClick(m)
+        End If
+    End Sub
+
+    Public Overrides Sub Refresh() Implements IGraphics.Refresh
         MyBase.Refresh()
     End Sub
 #End Region
 
 End Class
+
+''' <summary>
+''' BVToggle makes a BVButton flip Pushed on each click.
+''' </summary>
+Public Enum EButtonStyle
+    BVPush
+    BVToggle
+End Enum

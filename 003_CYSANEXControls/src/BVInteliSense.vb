@@ -38,6 +38,10 @@ Imports CYSANEX.Core
 
 
     Protected AList As CYSANEX.Core.BVArrayList
+    ''' <summary>
+    ''' The object added with each item, keyed by the item.
+    ''' </summary>
+    Protected Hash As New Hashtable
 
     '' width of data items
     Friend ReadOnly Property DataWidth() As Int32
@@ -442,6 +446,16 @@ End Class
         Initialize(ParentControl, Description)
     End Sub
 
+    ''' <summary>
+    ''' The description is the name. The item is one default row high across the list, and its
+    ''' icon is a square of that height.
+    ''' </summary>
+    Protected Overridable Sub Initialize(ByVal ParentControl As BVItmListBase, ByVal Description As String)
+        intName = Description
+        b = New Rectangle(0, 0, ParentControl.Width, ParentControl.DefaultItemSize.Height)
+        intDefaultIcoSize = New Size(b.Height, b.Height)
+    End Sub
+
     Public Overloads Property ParentGroup() As ItemGroup
         Get
             Return intParentGroup
@@ -453,7 +467,7 @@ End Class
 
     Public Overrides ReadOnly Property Height() As Int32
         Get
-            Return intRectangle.Height
+            Return b.Height
         End Get
     End Property
 
@@ -478,11 +492,11 @@ End Class
     End Property
 
     Protected Overridable Overloads Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs, ByVal left As Int32)
-        Dim rect As Rectangle = intRectangle
+        Dim rect As Rectangle = b
         Dim s As SizeF = p.Graphics.MeasureString(text, intFont)
         ' The text is centred vertically. For example, Y=20, height 16 and text height 13 give
         ' 20+8-6.5 = 21.5.
-        p.Graphics.DrawString(text, intFont, intBrushText, intRectangle.Left + 1, CSng(intRectangle.Y + 0.5 * intRectangle.Height - 0.5 * s.Height))
+        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + 1, CSng(b.Y + 0.5 * b.Height - 0.5 * s.Height))
         p.Graphics.DrawRectangle(intPen, rect)
     End Sub
 
@@ -494,13 +508,13 @@ End Class
     Public Overrides Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs)
         ' The highlight follows mouse hover, not IsSelected.
         If intMouseIsOver Then
-            p.Graphics.FillRectangle(intBrushSelected, intRectangle)
+            p.Graphics.FillRectangle(intBrushSelected, b)
         End If
 
         If intImg Is Nothing Then
             DrawText(intName, p, 2)
         Else
-            DrawImage(intImg, p, New Point(2, intRectangle.Y))
+            DrawImage(intImg, p, New Point(2, b.Y))
             DrawText(intName, p, intDefaultIcoSize.Width + 2)
         End If
     End Sub
@@ -526,7 +540,7 @@ End Class
     ''' The control repaints only when the hover state changes, not on every mouse move.
     ''' </summary>
     Protected Sub On_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intParentControl.MouseMove
-        If intRectangle.Contains(e.X, e.Y) Then
+        If b.Contains(e.X, e.Y) Then
             If Not intMouseIsOver Then
                 intMouseIsOver = True
                 intParentControl.Refresh()

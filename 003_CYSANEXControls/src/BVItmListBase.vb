@@ -144,7 +144,7 @@ Public Class BVItmListBase
                 intNColectorTmp = 0
 
                 For Ix As Integer = 0 To index - 1
-                    intNColectorTmp += CType(Me.intItems.Item(Ix), CYSANEX.Core.ItemBase).Height
+                    intNColectorTmp += CType(Me.intItems.Item(Ix), ItemBase).Height
                 Next Ix
 
                 GetInitialItemYPosition = intNColectorTmp
@@ -162,7 +162,7 @@ Public Class BVItmListBase
             Dim [iN] As Integer = 0
 
             For I As Integer = 0 To Me.intItems.Count - 1
-                [iN] += CType(Me.intItems.Item(I), CYSANEX.Core.ItemBase).Height
+                [iN] += CType(Me.intItems.Item(I), ItemBase).Height
             Next I
             Return [iN]
         End Get
@@ -196,7 +196,7 @@ Public Class BVItmListBase
     'Actualizar la posición y refrescar
     Protected Overridable Sub UpdatePositions()
         For i As Integer = 0 To Me.intItems.Count - 1
-            CType(Me.intItems.Item(i), CYSANEX.Core.ItemBase).Y = Me.GetCurrentItemYPosition(i)
+            CType(Me.intItems.Item(i), ItemBase).Y = Me.GetCurrentItemYPosition(i)
         Next
         Me.Refresh()
     End Sub

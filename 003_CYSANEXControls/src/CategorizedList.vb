@@ -61,14 +61,14 @@ Public Class CategorizedList
             Dim acum, i As Integer
             ' An empty list reports the default row height. An index outside the list breaks into
             ' the debugger and then returns 0.
-            If ListaItems.Count = 0 Then
+            If intItems.Count = 0 Then
                 Return intDefaultItemSize.Height
-            ElseIf index < ListaItems.Count And index >= 0 Then
+            ElseIf index < intItems.Count And index >= 0 Then
                 acum = 0
                 ' Adds the heights of all earlier items. With heights 20, 20, 30, index 2 starts
                 ' at 40.
                 For i = 0 To index - 1
-                    acum = CType(ListaItems.Item(i), ItemBase).Height + acum
+                    acum = CType(intItems.Item(i), ItemBase).Height + acum
                 Next
                 Return acum
             Else
@@ -94,10 +94,10 @@ Public Class CategorizedList
     Public Sub Add(ByVal Category As String)
         Dim myGroup As ItemGroup
         ' A category that already exists is left as it is.
-        If ListaItems.Contains(Category) Then
+        If intItems.Contains(Category) Then
         Else
             myGroup = New ItemGroup(Me, Category)
-            ListaItems.Add(Category, myGroup)
+            intItems.Add(Category, myGroup)
         End If
     End Sub
     Public Sub Add(ByVal o As Object, ByVal Description As String, ByVal Category As String)
@@ -105,10 +105,10 @@ Public Class CategorizedList
         Dim Item As New ListItem(Me, Description)
         ' Items create their category when it is missing, so Add(Category) never needs to be
         ' called first.
-        If Not ListaItems.Contains(Category) Then
+        If Not intItems.Contains(Category) Then
             Add(Category)
         End If
-        myGroup = CType(ListaItems.Item(Category), ItemGroup)
+        myGroup = CType(intItems.Item(Category), ItemGroup)
         myGroup.Add(Item)
     End Sub
     Protected Overloads Overrides Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
@@ -118,7 +118,7 @@ Public Class CategorizedList
         ' bar. The clip is widened again before the border is drawn.
         P.Graphics.Clip = New Region(Me.DataRectangle)
 
-        For Each IT In ListaItems.Values
+        For Each IT In intItems.Values
             Call IT.Redraw(sender, P)
         Next
 
@@ -137,13 +137,13 @@ Public Class CategorizedList
     Public Shadows Sub Clear()
         Dim g As ItemGroup
         Dim cnt As Integer
-        For cnt = 0 To ListaItems.Count - 1
-            g = CType(ListaItems.Item(cnt), ItemGroup)
+        For cnt = 0 To intItems.Count - 1
+            g = CType(intItems.Item(cnt), ItemGroup)
             g.Clear()
             RemoveHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
             RemoveHandler g.OnExpand, AddressOf Me.CaptureExpand
         Next
-        ListaItems.Clear()
+        intItems.Clear()
     End Sub
     Protected Sub On_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
         CheckScrollBar()

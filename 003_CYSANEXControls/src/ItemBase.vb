@@ -90,7 +90,7 @@ Public MustInherit Class ItemBase
         End Set
     End Property
 
-    Public Sub Refresh()
+    Public Sub Refresh() Implements IGraphics.Refresh
         ' Repaints the whole host control, not only this item's area.
         intParentControl.Refresh()
     End Sub
@@ -134,7 +134,7 @@ Public MustInherit Class ItemBase
         End If
     End Sub
 
-    Public Overridable Sub OnSomeSelected(ByVal sender As Object, ByVal e As EventArgs)
+    Public Overridable Sub OnSomeSelected(ByVal sender As Object, ByVal e As EventArgs) Implements ISeleccionable.OnSomeSelected
         ' Compared by reference; only the item that raised the shared event stays selected.
         If Not (sender Is Me) Then intSelectObj.IsSelected = False
     End Sub

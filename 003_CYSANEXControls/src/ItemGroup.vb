@@ -10,7 +10,7 @@ Imports CYSANEX.Core
 <Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Design", "CA1026")> _
 <CLSCompliant(True)> _
 Public Class ItemGroup
-    Inherits CommonItemBase
+    Inherits ItemBase
     Implements IComparable
 
     ''' <summary>
@@ -92,7 +92,7 @@ Public Class ItemGroup
             If intExpanded Then
                 TopBorder = intRect.TopBorder
                 For i = 0 To AList.Count - 1
-                    TopBorder += CType(AList(i), CommonItemBase).Height
+                    TopBorder += CType(AList(i), ItemBase).Height
                 Next i
                 intRect.Height = TopBorder + 2
                 Return intRect.Height
@@ -137,7 +137,7 @@ Public Class ItemGroup
                 If index < AList.Count And index >= 0 Then
                     total = 0
                     For i As Integer = 0 To index
-                        total += CType(AList(i), CommonItemBase).Height
+                        total += CType(AList(i), ItemBase).Height
                     Next i
                     Return total
                 Else
@@ -182,8 +182,8 @@ Public Class ItemGroup
         intBVButton.Location = New Point(intRect.X + 2, intRect.Y + 2) 'plus
 
         For i As Integer = 0 To AList.Count - 1
-            CType(AList(i), CommonItemBase).Y = yPos
-            yPos += CType(AList(i), CommonItemBase).Height
+            CType(AList(i), ItemBase).Y = yPos
+            yPos += CType(AList(i), ItemBase).Height
         Next
         intRect.Height = yPos + 2
     End Sub
@@ -195,7 +195,7 @@ Public Class ItemGroup
         If intExpanded Then
             p.Graphics.FillRectangle(intBrushCell, intRect.X, intRect.Y, CType(intParentControl, CategorizedList).DefaultRowHeight, intRect.Height - 1)
             For i As Integer = 0 To AList.Count - 1
-                CType(AList(i), CommonItemBase).Redraw(sender, p)
+                CType(AList(i), ItemBase).Redraw(sender, p)
             Next i
         End If
         ' The button and label are drawn last so they sit on top of the fills and items.

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 <Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Design", "CA1026")> _
 <CLSCompliant(True)> _
 Partial Public Class ListItem
-    Inherits CommonItemBase
+    Inherits ItemBase
     Implements IComparable
 
     Protected intName As String
@@ -17,6 +17,15 @@ Partial Public Class ListItem
     Public Sub New(ByVal ParentControl As CategorizedList, ByVal Description As String)
         MyBase.New(ParentControl)
         Initialize(ParentControl, Description)
+    End Sub
+
+    ''' <summary>
+    ''' The description is the name. The item is one default row high, from the group's left strip
+    ''' to the right of the data area.
+    ''' </summary>
+    Protected Overridable Sub Initialize(ByVal ParentControl As CategorizedList, ByVal Description As String)
+        intName = Description
+        b = New Rectangle(ParentControl.DefaultRowHeight, 0, ParentControl.DataWidth - ParentControl.DefaultRowHeight, ParentControl.DefaultRowHeight)
     End Sub
 
     Public Property ParentGroup() As ItemGroup
@@ -33,16 +42,16 @@ Partial Public Class ListItem
     ''' </summary>
     Public Overrides ReadOnly Property Height() As Integer
         Get
-            Return _BoundRect.Height
+            Return b.Height
         End Get
     End Property
 
     Protected Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs)
-        Dim R As Rectangle = _BoundRect
+        Dim R As Rectangle = b
         Dim StringSize As SizeF = p.Graphics.MeasureString(text, intFont)
         ' Centres the text vertically. A 20 px row with 14 px text draws at the top + 10 - 7 =
         ' top + 3.
-        p.Graphics.DrawString(text, intFont, intBrushText, _BoundRect.Left + 1, _BoundRect.Y + 0.5 * _BoundRect.Height - 0.5 * StringSize.Height)
+        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + 1, b.Y + 0.5 * b.Height - 0.5 * StringSize.Height)
         p.Graphics.DrawRectangle(intPen, R)
     End Sub
 

@@ -56,7 +56,7 @@ Public Class ListItemGroup
             If intExpanded Then
                 TopBorder = intRect.TopBorder
                 For i = 0 To AList.Count - 1
-                    TopBorder += CType(AList(i), CommonItemBase).Height
+                    TopBorder += CType(AList(i), ItemBase).Height
                 Next i
                 intRect.Height = TopBorder + 2
                 Return intRect.Height
@@ -100,7 +100,7 @@ Public Class ListItemGroup
                 If index < AList.Count And index >= 0 Then
                     total = 0
                     For i As Integer = 0 To index
-                        total += CType(AList(i), CommonItemBase).Height
+                        total += CType(AList(i), ItemBase).Height
                     Next i
                     Return total
                 Else
@@ -144,7 +144,7 @@ Public Class ListItemGroup
         If intExpanded Then
             p.Graphics.FillRectangle(intBrushCell, intRect.X, intRect.Y, CType(intParentControl, CategorizedList).DefaultRowHeight, intRect.Height - 1)
             For i As Integer = 0 To AList.Count - 1
-                CType(AList(i), CommonItemBase).Redraw(sender, p)
+                CType(AList(i), ItemBase).Redraw(sender, p)
             Next i
         End If
         ' Button and label are drawn after the fills and items so they stay visible.
@@ -160,8 +160,8 @@ Public Class ListItemGroup
         intBVButton.Location = New Point(intRect.X + 2, intRect.Y + 2) 'plus
 
         For i As Integer = 0 To AList.Count - 1
-            CType(AList(i), CommonItemBase).Y = yPos
-            yPos += CType(AList(i), CommonItemBase).Height
+            CType(AList(i), ItemBase).Y = yPos
+            yPos += CType(AList(i), ItemBase).Height
         Next
         intRect.Height = yPos + 2
     End Sub

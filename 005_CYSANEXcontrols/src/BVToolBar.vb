@@ -166,6 +166,13 @@ Partial Public Class BVToolBar
 #End Region
 
 #Region "Methods"
+    ''' <summary>
+    ''' Once the bar is on its parent it takes its size and lays out its bands.
+    ''' </summary>
+    Private Sub BVToolBar_Load(ByVal sender As Object, ByVal e As EventArgs)
+        OnResize(e)
+        UpdateBands()
+    End Sub
     Private ReEnter, ReEnter2 As Boolean
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         ' Setting Height, Width and Location below raises Resize again, so this flag stops

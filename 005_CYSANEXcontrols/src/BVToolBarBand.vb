@@ -38,6 +38,8 @@ Partial Public Class BVToolBarBand
     ''' </summary>
     Private WithEvents tmr As Timer
 
+    Protected AList As BVToolBarButtonCollection
+
     Public Event Change(ByVal sender As Object, ByVal e As EventArgs)
     Public Event ButtonClick(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs)
     Public Event ButtonDropDown(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs)
@@ -50,6 +52,21 @@ Partial Public Class BVToolBarBand
         MyBase.New()
         MyBase.Name = Name
         Initialize()
+    End Sub
+
+    ''' <summary>
+    ''' The button collection lays the band out again on each change. The grip is 10 pixels, a
+    ''' separator 6 and a drop-down's arrow part 12 along the band.
+    ''' </summary>
+    Protected Sub Initialize()
+        AList = New BVToolBarButtonCollection(intParent)
+        AddHandler AList.Change, AddressOf OnCollectionChange
+        tltipTxt = New ToolTipText
+        tmr = New Timer
+        MouseOver = -1
+        intTrackLenght = 10
+        intSeparatorDefaultLenght = 6
+        intDropDownDefaultLenght = 12
     End Sub
 
     Public Property ImageList() As ImageList

@@ -31,7 +31,7 @@ Partial Public Class BVToolBarButton
     ''' Shared by all buttons. Index returns intIdint, which the parameterless constructor also
     ''' appends to the default name.
     ''' </summary>
-    Protected Shared intId As Counter
+    Protected Shared intId As New Counter
     Protected intIdint As Integer
 
     Public Sub New()
@@ -46,6 +46,16 @@ Partial Public Class BVToolBarButton
         MyBase.New()
         MyBase.Name = Name
         Initialize()
+    End Sub
+
+    ''' <summary>
+    ''' Takes the next id; no image, no pushed image, and the PushButton style.
+    ''' </summary>
+    Protected Sub Initialize()
+        intIdint = CInt(intId.Increment())
+        intImageIndex = -1
+        intPushedImageIndex = -1
+        intStyle = ToolBarButtonStyle.PushButton
     End Sub
 
     Public Property DropDownMenu() As Menu

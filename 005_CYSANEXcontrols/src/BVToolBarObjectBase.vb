@@ -38,6 +38,14 @@ Partial Public MustInherit Class BVToolBarObjectBase
         Initialize()
     End Sub
 
+    ''' <summary>
+    ''' Bands and buttons start enabled and visible.
+    ''' </summary>
+    Private Sub Initialize()
+        intEnabled = True
+        intVisible = True
+    End Sub
+
     Public Property Name() As String
         Get
             Return intName

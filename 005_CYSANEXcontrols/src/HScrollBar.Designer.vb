@@ -22,9 +22,9 @@ Partial Public Class HScrollBar
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.btnLeft = New CYSANEX.controls.Button
-        Me.btnRight = New CYSANEX.controls.Button
-        Me.btnMiddle = New CYSANEX.controls.Button
+        Me.btnLeft = New BVButton
+        Me.btnRight = New BVButton
+        Me.btnMiddle = New BVButton
         Me.SuspendLayout()
         '
         'btnLeft
@@ -36,7 +36,7 @@ Partial Public Class HScrollBar
         Me.btnLeft.Location = New System.Drawing.Point(0, 0)
         Me.btnLeft.Name = "btnLeft"
         Me.btnLeft.Size = New System.Drawing.Size(22, 24)
-        Me.btnLeft.Style = CYSANEX.controls.Button.BtnStyle.TriangleLeft
+        Me.btnLeft.Style = BVButton.BtnStyle.TriangleLeft
         Me.btnLeft.TabIndex = 0
         Me.btnLeft.ToolTipTex = Nothing
         '
@@ -49,7 +49,7 @@ Partial Public Class HScrollBar
         Me.btnRight.Location = New System.Drawing.Point(130, 0)
         Me.btnRight.Name = "btnDown"
         Me.btnRight.Size = New System.Drawing.Size(22, 24)
-        Me.btnRight.Style = CYSANEX.controls.Button.BtnStyle.TriangleRight
+        Me.btnRight.Style = BVButton.BtnStyle.TriangleRight
         Me.btnRight.TabIndex = 1
         Me.btnRight.ToolTipTex = Nothing
         '
@@ -61,7 +61,7 @@ Partial Public Class HScrollBar
         Me.btnMiddle.Location = New System.Drawing.Point(28, 0)
         Me.btnMiddle.Name = "btnMiddle"
         Me.btnMiddle.Size = New System.Drawing.Size(22, 24)
-        Me.btnMiddle.Style = CYSANEX.controls.Button.BtnStyle.Close
+        Me.btnMiddle.Style = BVButton.BtnStyle.Close
         Me.btnMiddle.TabIndex = 2
         Me.btnMiddle.ToolTipTex = Nothing
         '
@@ -79,8 +79,8 @@ Partial Public Class HScrollBar
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents btnLeft As CYSANEX.controls.Button
-    Friend WithEvents btnRight As CYSANEX.controls.Button
-    Friend WithEvents btnMiddle As CYSANEX.controls.Button
+    Friend WithEvents btnLeft As BVButton
+    Friend WithEvents btnRight As BVButton
+    Friend WithEvents btnMiddle As BVButton
 
 End Class

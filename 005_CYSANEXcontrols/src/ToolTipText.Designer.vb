@@ -16,12 +16,12 @@ Partial Class ToolTipText
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents BtnClose As Button
+    Friend WithEvents BtnClose As BVButton
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.BtnClose = New Button()
+        Me.BtnClose = New BVButton()
         Me.SuspendLayout()
         '
         'BtnClose
@@ -31,7 +31,7 @@ Partial Class ToolTipText
         Me.BtnClose.Location = New System.Drawing.Point(232, 8)
         Me.BtnClose.Name = "BtnClose"
         Me.BtnClose.Size = New System.Drawing.Size(16, 16)
-        Me.BtnClose.Style = CYSANEX.controls.Button.BtnStyle.Close
+        Me.BtnClose.Style = BVButton.BtnStyle.Close
         Me.BtnClose.TabIndex = 0
         Me.BtnClose.ToolTipTex = Nothing
         '

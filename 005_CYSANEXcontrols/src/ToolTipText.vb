@@ -8,7 +8,7 @@ Imports CYSANEX.Core
 
 #Region " Private Fields "
 
-    Protected WithEvents intPopUpFrm As System.Windows.Forms.Form
+    Protected WithEvents intPopUpFrm As PopUpForm
 
     Protected intPen As Pen
     Protected intPenTckr As Pen
@@ -56,14 +56,9 @@ Imports CYSANEX.Core
     Protected Overridable Sub Initialize()
         Me.SetStyle(ControlStyles.SupportsTransparentBackColor, True)
 
-        intPopUpFrm = New Form
-        intPopUpFrm.ControlBox = False
-        intPopUpFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.None
+        intPopUpFrm = New PopUpForm
         intPopUpFrm.Name = "ToolTipText"
         intPopUpFrm.Text = "ToolTipText"
-
-        intPopUpFrm.ShowInTaskbar = False
-        intPopUpFrm.TopMost = True
 
         Me.Text = "ToolTipText"
 

@@ -18,8 +18,8 @@ Imports System.Collections
 
 #Region "Class level Variable declarations"
 
-    Private tlbar As BVToolbar
-    Private Alist As ArrayList
+    Protected tlbar As BVToolbar
+    Protected Alist As ArrayList
     Private TEnum As ArrayListEnumerator
 #End Region
 

@@ -22,9 +22,9 @@ Partial Public Class VScrollBar
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.btnUp = New CYSANEX.controls.Button
-        Me.btnDown = New CYSANEX.controls.Button
-        Me.btnMiddle = New CYSANEX.controls.Button
+        Me.btnUp = New BVButton
+        Me.btnDown = New BVButton
+        Me.btnMiddle = New BVButton
         Me.SuspendLayout()
         '
         'btnUp
@@ -36,7 +36,7 @@ Partial Public Class VScrollBar
         Me.btnUp.Location = New System.Drawing.Point(0, 0)
         Me.btnUp.Name = "btnUp"
         Me.btnUp.Size = New System.Drawing.Size(21, 22)
-        Me.btnUp.Style = CYSANEX.controls.Button.BtnStyle.TriangleUp
+        Me.btnUp.Style = BVButton.BtnStyle.TriangleUp
         Me.btnUp.TabIndex = 0
         Me.btnUp.ToolTipTex = Nothing
         '
@@ -49,7 +49,7 @@ Partial Public Class VScrollBar
         Me.btnDown.Location = New System.Drawing.Point(0, 128)
         Me.btnDown.Name = "btnDown"
         Me.btnDown.Size = New System.Drawing.Size(22, 22)
-        Me.btnDown.Style = CYSANEX.controls.Button.BtnStyle.TriangleDown
+        Me.btnDown.Style = BVButton.BtnStyle.TriangleDown
         Me.btnDown.TabIndex = 1
         Me.btnDown.ToolTipTex = Nothing
         '
@@ -61,7 +61,7 @@ Partial Public Class VScrollBar
         Me.btnMiddle.Location = New System.Drawing.Point(0, 19)
         Me.btnMiddle.Name = "btnMiddle"
         Me.btnMiddle.Size = New System.Drawing.Size(21, 22)
-        Me.btnMiddle.Style = CYSANEX.controls.Button.BtnStyle.Close
+        Me.btnMiddle.Style = BVButton.BtnStyle.Close
         Me.btnMiddle.TabIndex = 2
         Me.btnMiddle.ToolTipTex = Nothing
         '
@@ -78,8 +78,8 @@ Partial Public Class VScrollBar
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents btnUp As CYSANEX.controls.Button
-    Friend WithEvents btnDown As CYSANEX.controls.Button
-    Friend WithEvents btnMiddle As CYSANEX.controls.Button
+    Friend WithEvents btnUp As BVButton
+    Friend WithEvents btnDown As BVButton
+    Friend WithEvents btnMiddle As BVButton
 
 End Class
