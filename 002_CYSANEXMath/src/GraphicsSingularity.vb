@@ -9,7 +9,7 @@ Imports System.Math
 ''' Singularity that also carries four icons, one each for a pole or a zero with or without a
 ''' conjugate partner.
 ''' </summary>
-Public Class GraphicsSingularity : Inherits Singularity : Implements IIconnable
+<Serializable()> Public Class GraphicsSingularity : Inherits Singularity : Implements IIconnable
 
     Protected intZeroIco As Icon
     Protected intPoleIco As Icon
@@ -42,13 +42,13 @@ Public Class GraphicsSingularity : Inherits Singularity : Implements IIconnable
             ' Nothing is ignored, so an icon can never be cleared through this property.
             If Not Value Is Nothing Then
                 If SingularitieType = SingType.Polo Then
-                    If Conjugate Is Nothing Then
+                    If Conjugate IsNot Nothing Then
                         intPoleConjIco = Value
                     Else
                         intPoleIco = Value
                     End If
                 Else
-                    If Conjugate Is Nothing Then
+                    If Conjugate IsNot Nothing Then
                         intZeroConjIco = Value
                     Else
                         intZeroIco = Value
@@ -118,6 +118,11 @@ Public Class GraphicsSingularity : Inherits Singularity : Implements IIconnable
     Public Sub New(ByVal Real As Single, ByVal Imaginary As Single, ByVal order As Integer, ByVal IsPole As Boolean)
         MyBase.New(Real, Imaginary, order, IsPole)
 
+    End Sub
+
+    Public Sub New(ByVal info As Runtime.Serialization.SerializationInfo, ByVal context As Runtime.Serialization.StreamingContext)
+        MyBase.New(info, context)
+        Initialize()
     End Sub
 
 #End Region

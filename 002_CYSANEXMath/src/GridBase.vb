@@ -47,12 +47,12 @@ Public Class GridBase
 
     Public Function ConvertX(ByVal x As Single) As Single
         ' The rounding position comes from the rounded Log10 of the spacing. Example: dx 0.01
-        ' passes -2 to RoundNumber.
-        Return CSng(BVMathFunctions.RoundNumber(x, CInt(System.Math.Log10(dx))))
+        ' passes 2 to RoundNumber.
+        Return CSng(BVMathFunctions.RoundNumber(x, CInt(-System.Math.Log10(dx))))
     End Function
 
     Public Function ConvertY(ByVal y As Single) As Single
-        Return CSng(BVMathFunctions.RoundNumber(y, CInt(System.Math.Log10(dy))))
+        Return CSng(BVMathFunctions.RoundNumber(y, CInt(-System.Math.Log10(dy))))
     End Function
 
     Public Sub New(ByVal RangeX As Single, ByVal RangeY As Single, ByVal Factor As Single)

@@ -41,7 +41,7 @@ End Class
 #End Region
 
 
-    Public Class RealParameter
+    <Serializable()> Public Class RealParameter
         Inherits ParameterBase
 
         Protected intValue As Single
@@ -69,15 +69,16 @@ End Class
         End Property
 
         Public Sub New(ByVal info As Runtime.Serialization.SerializationInfo, ByVal context As Runtime.Serialization.StreamingContext)
-            MyBase.New()
+            MyBase.New(info, context)
+            intValue = info.GetSingle("intValue")
         End Sub
 
         ''' <summary>
-        ''' Stores intSpaceDec under the key "intComm". SetType records the concrete runtime type,
-        ''' so a subclass is rebuilt as itself.
+        ''' Stores Value under the key "intValue"; the base adds the name data and SetType records
+        ''' the concrete runtime type, so a subclass is rebuilt as itself.
         ''' </summary>
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
-            info.AddValue("intComm", intSpaceDec)
-            info.SetType(Me.GetType)
+            info.AddValue("intValue", intValue)
+            MyBase.GetObjectData(info, context)
         End Sub
     End Class

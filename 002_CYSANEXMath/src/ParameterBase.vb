@@ -69,6 +69,7 @@ Public MustInherit Class ParameterBase : Inherits SerializableBlock
                                ByVal Name As String)
 
         intSpaceDec = New SpaceableDescribible(Me, [NameSpace], Name)
+        intVarsNames.Add(Name)
 
     End Sub
 
@@ -83,7 +84,9 @@ Public MustInherit Class ParameterBase : Inherits SerializableBlock
         End Get
         Set(ByVal Value As String)
             If CheckName(Value) Then Exit Property
+            intVarsNames.Remove(intSpaceDec.Name)
             intSpaceDec.Name = Value
+            intVarsNames.Add(Value)
             RaiseEvent NameChange(Me, New System.EventArgs)
         End Set
     End Property

@@ -17,8 +17,7 @@ Public Structure PointC
         intX = initX
     End Sub
     Public Sub New(ByVal initPolar As CYSANEX.Math.ComplexPolar, ByVal initX As Double)
-        Z.Real = initPolar.Modulo
-        Z.Imaginary = initPolar.Angulo
+        Z.Polar = initPolar
         intX = initX
     End Sub
     Public Sub New(ByVal initComplexU As CYSANEX.Math.ComplexUndefinied, ByVal initX As Double)

@@ -436,7 +436,9 @@ Public Class Singularity : Inherits Parameter : Implements ICloneable
     Public Overrides Sub GetObjectData(ByVal info As Runtime.Serialization.SerializationInfo, _
                    ByVal context As Runtime.Serialization.StreamingContext)
         'hacer siempre 
-        info.AddValue("intValue", intValue)
+        info.AddValue("intSingularitieType", intSingularitieType)
+        info.AddValue("intOrder", intOrder)
+        info.AddValue("intConjugate", intConjugate)
 
         MyBase.GetObjectData(info, context)
 
