@@ -23,7 +23,7 @@ Public Class Seleccionable
 
 #End Region
 #Region "Constructores Públicos"
-    Shared Sub New()
+    Sub New()
         intCount += 1
     End Sub
 

@@ -40,7 +40,7 @@ Public MustInherit Class SerializableBlock
     End Function
     Public Shared Function DeSerialize(ByVal B() As Byte) As SerializableBlock
         Dim bf As New BinaryFormatter
-        Dim mm As New MemoryStream(B, 0, B.Length - 1)
+        Dim mm As New MemoryStream(B, 0, B.Length)
         Dim scb As SerializableBlock
 
         bf.AssemblyFormat = Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple

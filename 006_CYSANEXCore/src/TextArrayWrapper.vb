@@ -176,6 +176,8 @@ Public Class TextArrayWrapper
 				i = InStrReturnChar(l, t)
 				k += 1
 			Loop While i > 0
+			ReDim Preserve ARR(k)
+			ARR(k) = l
 		Else
 			ARR(0) = l
 		End If
@@ -201,6 +203,8 @@ Public Class TextArrayWrapper
 	Public Sub Draw(ByVal Text As String, ByVal G As Graphics, ByVal Font As Font, ByVal BrushFont As Brush)
 		Dim t As TextArrayWrapper
 		t = WrappText(Text, G, Font)
+		t.Text = Text
+		t.Bounds = intBounds
 		t.Draw(G, Font, BrushFont)
 	End Sub
 	Public Shared Function InStrReturnChar(ByVal t As String, ByRef CharLenght As Integer) As Integer
@@ -241,6 +245,7 @@ Public Class TextArrayWrapper
 		ml = G.MeasureString(" ", Font).Height
 		mt = intBounds.Y   'Mt varible Lenght temporal
 		For i = 0 To ARR.GetUpperBound(0)
+			If ARR(i) = "" Then mt += ml + 2 : Continue For
 			aux2 = WrappText(ARR(i), G, Font)
 			intTextA = aux2.TextArray
 			intLenghtA = aux2.LenghtArray
