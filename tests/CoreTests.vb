@@ -126,6 +126,9 @@ Public Class CoreTests
         Assert.Equal("CoreTests.C3b.y", b.Space.FullName)
         Assert.True(target.Contains(b))
         Assert.False(a.Space.MembersContainer.Contains(b))
+        Dim c As New Member("CoreTests.C3a", "y")
+        c.Space.NameSpace = "CoreTests.C3b"
+        Assert.True(c.Space.MembersContainer.Contains(c))
 
         Assert.Equal("x", a.Space.Description)
         a.Space.BriefDescription = "brief"

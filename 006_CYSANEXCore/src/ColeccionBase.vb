@@ -528,10 +528,10 @@ Public Class Spaceable
         Set(ByVal Value As String)
             If intNSMembers.Name <> Value Then
                 If NameSpaceManager.Contains(Value) Then
-                    intNSMembers.Remove(CType(intParent, INameable))
                     Dim ns As NSMemberContainer = _
                         NameSpaceManager.Item(Value)
                     If Not ns.Contains(Name) Then
+                        intNSMembers.Remove(CType(intParent, INameable))
                         intNSMembers = ns
                         intNSMembers.Add(CType(intParent, INameable))
                     Else
