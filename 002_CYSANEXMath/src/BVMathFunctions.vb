@@ -481,7 +481,7 @@ Public NotInheritable Class BVMathFunctions
         cof(1) = -86.5053203294168
         cof(2) = 24.0140982408309
         cof(3) = -1.23173957245015
-        cof(4) = -1.23173957245015
+        cof(4) = 0.00120865097386618
         cof(5) = -0.000005395239384953
         ' n is Integer, so only integral arguments reach the series. The later division by n needs
         ' n > 0.
@@ -579,7 +579,7 @@ Public NotInheritable Class BVMathFunctions
         ' Angles within plus or minus Pi/2, the right half-plane, give modulus 1.
         If Z1.Angulo <= BVMathFunctions.PiSobre2 And Z1.Angulo >= -BVMathFunctions.PiSobre2 Then
             locComplPolar.Modulo = 1
-        ElseIf Z1.Angulo <= PI Or Z1.Angulo >= -PI Then
+        ElseIf Z1.Angulo <= PI And Z1.Angulo >= -PI Then
             locComplPolar.Modulo = 0
         Else
             cAux.Angulo = BVMathFunctions.ShrinkAngle(Z1.Angulo, False)
@@ -940,7 +940,7 @@ Public NotInheritable Class BVMathFunctions
 
             If Z2.Imaginary = 0 And Z2.Real = 0 Then
                 Local1ComplD.Real = 1
-                Local1ComplD.Imaginary = 1
+                Local1ComplD.Imaginary = 0
             Else
                 ' Same exp(z2 * ln z1) path as the real-base case, with the same cap at 80.
                 lXRate1 = 0.5 * System.Math.Log(System.Math.Pow(Z1.Real, 2) + _
@@ -1119,7 +1119,7 @@ Public NotInheritable Class BVMathFunctions
         LocCambio.Real = 1 - Z1.Imaginary
         LocCambio.Imaginary = Z1.Real
         LocCambio2.Real = 1 + Z1.Imaginary
-        LocCambio2.Imaginary = Z1.Real
+        LocCambio2.Imaginary = -Z1.Real
         LocCambio2 = Division(LocCambio, LocCambio2)
         LocCambio2 = Ln(LocCambio2)
         LocCambio.Real = 0
@@ -1543,10 +1543,10 @@ Public NotInheritable Class BVMathFunctions
         End If
 
         If Not BlnBetween360 Then
-            If DegreeAngle > 360 / 2 Then
-                LocalAngle = DegreeAngle - (360 / 2)
-            ElseIf DegreeAngle < -360 / 2 Then
-                LocalAngle = DegreeAngle + (360 / 2)
+            If LocalAngle > 360 / 2 Then
+                LocalAngle = LocalAngle - 360
+            ElseIf LocalAngle < -360 / 2 Then
+                LocalAngle = LocalAngle + 360
             End If
         End If
         Return LocalAngle
@@ -1569,10 +1569,10 @@ Public NotInheritable Class BVMathFunctions
         End If
 
         If Not BlnBetween360 Then
-            If RadAngle > CYSANEX.Math.BVMathFunctions.Pi2 / 2 Then
-                LocalAngle = RadAngle - (CYSANEX.Math.BVMathFunctions.Pi2 / 2)
-            ElseIf RadAngle < -(CYSANEX.Math.BVMathFunctions.Pi2 / 2) Then
-                LocalAngle = RadAngle + (CYSANEX.Math.BVMathFunctions.Pi2 / 2)
+            If LocalAngle > CYSANEX.Math.BVMathFunctions.Pi2 / 2 Then
+                LocalAngle = LocalAngle - CYSANEX.Math.BVMathFunctions.Pi2
+            ElseIf LocalAngle < -(CYSANEX.Math.BVMathFunctions.Pi2 / 2) Then
+                LocalAngle = LocalAngle + CYSANEX.Math.BVMathFunctions.Pi2
             End If
         End If
         Return LocalAngle

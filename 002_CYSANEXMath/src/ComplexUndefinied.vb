@@ -78,7 +78,7 @@ Public Structure ComplexUndefinied
             If intETypeOfComplex = ETypeOfComplex.Binomical Then
                 intX = Value
             Else
-                intX = ComplexModule(Value, intY)
+                Polar = BinomicToPolar(Value, Imaginary)
             End If
         End Set
     End Property
@@ -94,7 +94,7 @@ Public Structure ComplexUndefinied
             If intETypeOfComplex = ETypeOfComplex.Binomical Then
                 intY = Value
             Else
-                intY = ComplexModule(intX, Value)
+                Polar = BinomicToPolar(Real, Value)
             End If
         End Set
     End Property
@@ -110,7 +110,7 @@ Public Structure ComplexUndefinied
             If intETypeOfComplex = ETypeOfComplex.Polar Then
                 intX = Value
             Else
-                intX = BVMathFunctions.Real(Value, intY)
+                Binomical = PolarToBinomic(Value, BinomicToPolar(intX, intY).Angulo)
             End If
         End Set
     End Property
@@ -136,13 +136,13 @@ Public Structure ComplexUndefinied
                 If intETypeOfComplex = ETypeOfComplex.Polar Then
                     intY = Value
                 Else
-                    intY = RotateVector(Me, Value).Imaginary
+                    Binomical = RotateVector(Me, Value).Binomical
                 End If
             Else
                 If intETypeOfComplex = ETypeOfComplex.Polar Then
                     intY = Degree2Rad(Value, False)
                 Else
-                    intY = RotateVector(Me, Degree2Rad(Value, False)).Imaginary
+                    Binomical = RotateVector(Me, Degree2Rad(Value, False)).Binomical
                 End If
             End If
         End Set
@@ -284,11 +284,11 @@ Public Structure ComplexUndefinied
             Strs(0) = "+j*"
             Strs(1) = "-j*"
             Strs(2) = "j*"
-            Strs(3) = "j"
+            Strs(3) = "- j"
             Strs(4) = "+j"
             Strs(5) = "-j"
             Strs(6) = "+ j"
-            Strs(7) = "- j"
+            Strs(7) = "j"
             str = Trim(str)
             Dim i As Integer
             Dim leftsize As Integer

@@ -161,7 +161,7 @@ End Enum
       ' Only the significant-figures mode rounds first. In both modes the scaling below truncates
       ' with Int.
       If TypeOfCifres = BVStrMath.TypeOfDecimales.TCifrasSignificativas Then
-         SigNum = BVMathFunctions.RoundNumber(SigNum, CifrasSign)
+         SigNum = BVMathFunctions.RoundNumber(System.Math.Abs(Valor), CifrasSign)
       End If
 
       ' num is 10^CifrasSign, so Int(x*num)/num keeps CifrasSign decimals of the prefixed value,
