@@ -232,6 +232,10 @@ Partial Public Class BVToolBar
         RaiseEvent ButtonClick(sender, e)
     End Sub
 
+    Protected Sub OnButtonDropDown(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs) Handles AList.ButtonDropDown
+        RaiseEvent ButtonDropDown(sender, e)
+    End Sub
+
     Protected Sub UpdateBands()
         Dim I As Integer
         Dim IntX, IntY As Integer
@@ -255,9 +259,9 @@ Partial Public Class BVToolBar
 
     Protected Overridable Sub Redraw(ByVal sender As Object, ByVal P As PaintEventArgs) Handles Me.Paint
         If intBorderStyle = BorderStyle.FixedSingle Then
-            ControlPaint.DrawBorder3D(P.Graphics, Location.X + 1, Location.Y + 1, Width - 2, Height - 1, Border3DStyle.RaisedOuter)
+            ControlPaint.DrawBorder3D(P.Graphics, 1, 1, Width - 2, Height - 1, Border3DStyle.RaisedOuter)
         ElseIf intBorderStyle = BorderStyle.Fixed3D Then
-            ControlPaint.DrawBorder(P.Graphics, New Rectangle(Location.X + 1, Location.Y + 1, Width - 2, Height - 1), ControlPaint.Dark(BackColor), ButtonBorderStyle.Outset)
+            ControlPaint.DrawBorder(P.Graphics, New Rectangle(1, 1, Width - 2, Height - 1), ControlPaint.Dark(BackColor), ButtonBorderStyle.Outset)
         End If
         Dim I As Integer
         ' Bands are drawn after the border, so they paint over it wherever the two overlap.

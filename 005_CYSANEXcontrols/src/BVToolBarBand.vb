@@ -163,7 +163,7 @@ Partial Public Class BVToolBarBand
             Dim bt As BVToolBarButton
             ' Reassigning the same toolbar does nothing.
             If intParent Is Value Then Exit Property
-            If Not intParent Is Nothing AndAlso intParent Is Value Then
+            If Not intParent Is Nothing AndAlso intParent IsNot Value Then
                 intParent.Bands.Remove(Me)
             End If
             intParent = Value
@@ -277,6 +277,7 @@ Partial Public Class BVToolBarBand
         Dim m As Integer
         Dim intRecPic As Rectangle
         If Not intVisible Then Exit Sub
+        If Not intEnabled Then Exit Sub
         For m = 0 To AList.Count - 1
             If AList(m).Enabled Then
                 If AList(m).Visible Then
@@ -298,15 +299,16 @@ Partial Public Class BVToolBarBand
                                 intRecPic.Y += intParent.ButtonSize.Height
                                 intRecPic.Height -= intParent.ButtonSize.Height
                             End If
-                            ' A press on the arrow part of a button with a menu only opens the
-                            ' menu and raises no ButtonClick. A press on the image part, or on
-                            ' a button with no menu, falls through to ButtonClick. Only a
-                            ' ContextMenu is shown; any other Menu type still returns without
-                            ' ButtonClick.
+                            ' A press on the arrow part of a button with a menu only raises
+                            ' ButtonDropDown and opens the menu, and raises no ButtonClick. A
+                            ' press on the image part, or on a button with no menu, falls
+                            ' through to ButtonClick. Only a ContextMenu is shown; any other
+                            ' Menu type still returns without ButtonClick.
                             If intRecPic.Contains(e.X, e.Y) AndAlso Not AList(m).DropDownMenu Is Nothing Then
                                 If TypeOf (AList(m).DropDownMenu) Is ContextMenu Then
                                     ' The menu opens at the button's bottom-right corner, in
                                     ' toolbar coordinates.
+                                    RaiseEvent ButtonDropDown(Me, New BVToolBarButtonClickEventArgs(AList.Item(m)))
                                     CType(AList(m).DropDownMenu, ContextMenu).Show(intParent, New Point(AList(m).Rectangle.Right, AList(m).Rectangle.Bottom))
                                 End If
                                 Exit Sub

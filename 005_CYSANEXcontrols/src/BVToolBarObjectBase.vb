@@ -76,7 +76,7 @@ Partial Public MustInherit Class BVToolBarObjectBase
             Return intParent
         End Get
         Set(ByVal Value As BVToolBar)
-            If Not intParent Is Nothing AndAlso intParent Is Value Then
+            If Not intParent Is Nothing AndAlso intParent IsNot Value AndAlso TypeOf Me Is BVToolBarBand Then
                 intParent.Bands.Remove(Me)
             End If
             intParent = Value

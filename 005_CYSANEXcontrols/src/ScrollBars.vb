@@ -28,6 +28,7 @@ Partial Public Class HScrollBar
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        intOrientation = ScrollOrientation.HorizontalScroll
     End Sub
 
     ''' <summary>
@@ -83,13 +84,13 @@ Partial Public Class HScrollBar
             ' wide arrows, a thumb at 76 gives 100 * 54 / 108 = 50.
             intValue = intMax * (intPos - btnLeft.Width) / (Width - btnLeft.Width - btnRight.Width)
             If (intPos = intMin) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
             ElseIf (intPos = intMax) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
             ElseIf (intValue > intOldValue) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, intOldValue, CInt(intValue), intOrientation))
             Else
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, intOldValue, CInt(intValue), intOrientation))
             End If
         End If
     End Sub
@@ -196,13 +197,13 @@ Partial Public Class VScrollBar
             ' = 50.
             intValue = intMax * (intPos - btnUp.Height) / (Height - btnUp.Height - btnDown.Height)
             If (intPos = intMin) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
             ElseIf (intPos = intMax) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
             ElseIf (intValue > intOldValue) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, intOldValue, CInt(intValue), intOrientation))
             Else
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, intOldValue, CInt(intValue), intOrientation))
             End If
         End If
     End Sub

@@ -2,7 +2,7 @@ Imports CYSANEX.Core
 
 ''' <summary>
 ''' Listens to each band's Change and VisibilityChange as its own change and passes band button
-''' clicks on as ButtonClick.
+''' clicks on as ButtonClick and drop-down presses as ButtonDropDown.
 ''' </summary>
 <CLSCompliant(True)> Public Class BVToolBarBandCollection
     Inherits BVToolBarCollectionBase
@@ -31,12 +31,14 @@ Imports CYSANEX.Core
                 RemoveHandler CType(MyBase.Item(index), BVToolBarBand).Change, AddressOf OnChange
                 RemoveHandler CType(MyBase.Item(index), BVToolBarBand).VisibilityChange, AddressOf OnChange
                 RemoveHandler CType(MyBase.Item(index), BVToolBarBand).ButtonClick, AddressOf OnButtonClick
+                RemoveHandler CType(MyBase.Item(index), BVToolBarBand).ButtonDropDown, AddressOf OnButtonDropDown
             End If
             MyBase.Item(index) = Value
             OnChange(Me, New EventArgs())
             AddHandler Value.Change, AddressOf OnChange
             AddHandler Value.VisibilityChange, AddressOf OnChange
             AddHandler Value.ButtonClick, AddressOf OnButtonClick
+            AddHandler Value.ButtonDropDown, AddressOf OnButtonDropDown
         End Set
     End Property
 
@@ -61,6 +63,7 @@ Imports CYSANEX.Core
         AddHandler band.Change, AddressOf OnChange
         AddHandler band.VisibilityChange, AddressOf OnChange
         AddHandler band.ButtonClick, AddressOf OnButtonClick
+        AddHandler band.ButtonDropDown, AddressOf OnButtonDropDown
     End Function
 
     Public Shadows Sub Remove(ByVal band As BVToolBarBand)
@@ -70,6 +73,7 @@ Imports CYSANEX.Core
         RemoveHandler band.Change, AddressOf OnChange
         RemoveHandler band.VisibilityChange, AddressOf OnChange
         RemoveHandler band.ButtonClick, AddressOf OnButtonClick
+        RemoveHandler band.ButtonDropDown, AddressOf OnButtonDropDown
     End Sub
 
     Public Shadows Sub AddRange(ByVal bands() As BVToolBarBand)
@@ -79,6 +83,7 @@ Imports CYSANEX.Core
             AddHandler bands(i).Change, AddressOf OnChange
             AddHandler bands(i).VisibilityChange, AddressOf OnChange
             AddHandler bands(i).ButtonClick, AddressOf OnButtonClick
+            AddHandler bands(i).ButtonDropDown, AddressOf OnButtonDropDown
         Next
         ' One change notification for the whole range.
         OnChange(Me, New EventArgs())
@@ -86,6 +91,10 @@ Imports CYSANEX.Core
 
     Protected Shadows Sub OnButtonClick(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs)
         RaiseEvent ButtonClick(sender, e)
+    End Sub
+
+    Protected Sub OnButtonDropDown(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs)
+        RaiseEvent ButtonDropDown(sender, e)
     End Sub
 
 End Class

@@ -87,6 +87,7 @@ Imports System.Collections
         End Get
         Set(ByVal Value As Object)
             ' Change follows the store, so handlers see the new value.
+            CType(Value, BVToolBarObjectBase).Parent = tlbar
             Alist.Item(index) = Value
             RaiseEvent Change(Me, New System.EventArgs)
         End Set
@@ -120,6 +121,7 @@ Imports System.Collections
     End Function
     Public Sub Insert(ByVal index As Integer, ByVal value As Object) Implements System.Collections.IList.Insert
         ' The index may run from 0 to Count; Count appends at the end.
+        CType(value, BVToolBarObjectBase).Parent = tlbar
         Alist.Insert(index, value)
         RaiseEvent Change(Me, New System.EventArgs)
     End Sub
@@ -132,6 +134,7 @@ Imports System.Collections
 #Region "defining protected methods.."
     Protected Overridable Function Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
         ' Returns the new item's index, which is the old count: adding to a list of 3 gives 3.
+        CType(value, BVToolBarObjectBase).Parent = tlbar
         Add = Alist.Add(value)
         RaiseEvent Change(Me, New System.EventArgs)
     End Function

@@ -20,6 +20,7 @@ Partial Public Class [ScrollBar]
     Protected intStep As Single
     Protected intSmallStep As Single
     Protected intValue As Single
+    Protected intOrientation As ScrollOrientation = ScrollOrientation.VerticalScroll
 
 #End Region
 
@@ -136,9 +137,9 @@ Partial Public Class [ScrollBar]
         If (intValue < intMax) Then intValue += intStep
         If (intValue > intMax) Then
             intValue = intMax
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
         Else
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, intOldValue, CInt(intValue), intOrientation))
         End If
     End Sub
 
@@ -147,9 +148,9 @@ Partial Public Class [ScrollBar]
         If (intValue < intMax) Then intValue += intSmallStep
         If (intValue > intMax) Then
             intValue = intMax
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
         Else
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.SmallIncrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.SmallIncrement, intOldValue, CInt(intValue), intOrientation))
         End If
     End Sub
 
@@ -161,9 +162,9 @@ Partial Public Class [ScrollBar]
         If (intValue > intMin) Then intValue -= intSmallStep
         If (intValue < intMin) Then
             intValue = intMin
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, CInt(intValue), intOldValue, (ScrollOrientation.VerticalScroll)))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
         Else
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.SmallDecrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.SmallDecrement, intOldValue, CInt(intValue), intOrientation))
         End If
     End Sub
 
@@ -172,9 +173,9 @@ Partial Public Class [ScrollBar]
         If (intValue > intMin) Then intValue -= intStep
         If (intValue < intMin) Then
             intValue = intMin
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, CInt(intValue), intOldValue, (ScrollOrientation.VerticalScroll)))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
         Else
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, intOldValue, CInt(intValue), intOrientation))
         End If
     End Sub
 #End Region
@@ -199,15 +200,15 @@ Partial Public Class [ScrollBar]
         intValue -= (e.Delta() * intStep / 100)
         If (intValue < intMin) Then
             intValue = intMin
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
         ElseIf (intValue > intMax) Then
             intValue = intMax
-            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+            MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
         Else
             If (e.Delta() > 0) Then
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, intOldValue, CInt(intValue), intOrientation))
             Else
-                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, CInt(intValue), intOldValue, ScrollOrientation.VerticalScroll))
+                MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, intOldValue, CInt(intValue), intOrientation))
             End If
         End If
         ' The thumb is repositioned after every wheel event, including clamped ones.
