@@ -21,8 +21,6 @@ Imports CYSANEX.Core
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-
-        Initialize()
     End Sub
 
     ''' <summary>

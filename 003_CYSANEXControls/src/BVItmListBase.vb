@@ -55,6 +55,7 @@ Public Class BVItmListBase
     Protected Overridable Sub Initialize()
         ' -1 means no item is selected.
         Me.intSelectedItm = -1
+        Me.intDefaultItemSize.Height = 20
         Me.intSelectObj = New Core.Seleccionable
         Me.intSelectObj.IsSelected = False
 

@@ -12,7 +12,6 @@ Public Class CategorizedList
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        Initialize()
     End Sub
 
     Friend ReadOnly Property DataWidth() As Integer

@@ -51,8 +51,26 @@ Imports GraphicsObjects
     Public Sub New()
         'Call the designer generated Init.
         InitializeComponent()
-        'Call the base Initialization.
-        Me.Initialize()
+    End Sub
+
+    ''' <summary>
+    ''' Runs once, from the base constructor: 64x48 thumbnails 10 px from the left edge with 5 px
+    ''' between them, the preview on and no item under the pointer.
+    ''' </summary>
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        AList = New List(Of ImageItem)
+        HTbl = New Dictionary(Of Object, ImageItem)
+        intBorders = New FrameBorders(0, 0, Width, Height)
+        intBorders.Reset(10, 5, 5, 5)
+        intTxtWrapper = New TextArrayWrapper
+        intToolTipText = New ToolTipText(Me)
+        intThumbSize = New Size(64, 48)
+        intWHFactor = CSng(intThumbSize.Width / intThumbSize.Height)
+        intEnablePreview = True
+        intMouseOver = -1
+        AddHandler Me.Paint, AddressOf Redraw
+        AddHandler Seleccionable.AfterDeSelection, AddressOf OnDeSellection
     End Sub
 
     Public Event ItemRemoved As ItemRemovedEventHandler
@@ -61,8 +79,8 @@ Imports GraphicsObjects
 
 
     ''' <summary>
-    ''' Shared working reference. The position and height helpers also assign it while looping, so
-    ''' its value does not survive a call to them.
+    ''' Shared working reference. The position and height helpers loop with their own local, so
+    ''' the item set by Add or Remove survives the layout in AddCommon.
     ''' </summary>
     Private iitm As ImageItem
     ''' <summary>
@@ -154,8 +172,9 @@ Imports GraphicsObjects
 
     <System.ComponentModel.Browsable(False)> Public ReadOnly Property GetSelectedObject() As Object
         Get
-            ' -1 means nothing is selected. Callers get Nothing plus an Information message.
-            If intSelectedItm >= 0 Then
+            ' -1, or an index left past the end by Remove or Clear, means nothing is selected.
+            ' Callers get Nothing plus an Information message.
+            If intSelectedItm >= 0 And intSelectedItm < AList.Count Then
                 Return AList(intSelectedItm).objPtr
             Else
                 MyBase.RaiseSendMessage(Me, New MessageEventArgs("No Object was selected", MessageEventArgs.EMessageType.Information))
@@ -456,6 +475,7 @@ Imports GraphicsObjects
             ' With heights 50 and 60 and TopBorder 5, index 2 gives 110 + 3 * 5 = 125.
             If index <= AList.Count Then
                 Dim i As Integer 'R
+                Dim iitm As ImageItem
                 For i = 0 To index - 1
                     iitm = AList(i)
                     offset += iitm.Height()
@@ -476,6 +496,7 @@ Imports GraphicsObjects
             ' and 60 with TopBorder 5 give 110 + 15 = 125.
             Dim i As Integer 'R
             Dim offset As Integer
+            Dim iitm As ImageItem
             For i = 0 To AList.Count - 1
                 iitm = AList(i)
                 offset += iitm.Height()
@@ -506,7 +527,7 @@ Imports GraphicsObjects
     Protected Overrides Sub UpdatePositions()
         Dim i As Integer 'R
         For i = 0 To AList.Count - 1
-            AList(i).Y = GetInitialItemYPosition(i)
+            AList(i).Y = GetCurrentItemYPosition(i)
         Next
         MyBase.Refresh()
     End Sub

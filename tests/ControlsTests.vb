@@ -1,0 +1,106 @@
+''' <summary>
+''' The 003 controls hosted on a shown form and used as a user would: the protected On* handlers
+''' stand in for the mouse and keyboard.
+''' </summary>
+Public Class ControlsTests
+
+    Private Shared Sub Raise(ByVal ctl As Object, ByVal name As String, ByVal e As EventArgs)
+        ctl.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(ctl, New Object() {e})
+    End Sub
+
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Dim t As Type = o.GetType()
+        Do
+            Dim p = t.GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            Dim f = t.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            t = t.BaseType
+        Loop
+    End Function
+
+    Private Shared Function Click(ByVal x As Integer, ByVal y As Integer) As MouseEventArgs
+        Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+    End Function
+
+    ''' <summary>How many times the list is subscribed to the shared Seleccionable.Selected.</summary>
+    Private Shared Function SelectedSubscriptions(ByVal lst As Object) As Integer
+        Dim d = CType(GetType(Seleccionable).GetField("SelectedEvent", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing), [Delegate])
+        Return d.GetInvocationList().Count(Function(h) h.Target Is lst)
+    End Function
+
+    Private Shared Function Shown(ByVal ctl As Control) As Form
+        Dim frm As New Form With {.ClientSize = New Size(400, 300)}
+        frm.Controls.Add(ctl)
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    Private Class Picture
+        Implements IImageChange, INameable
+        Public Event DataChanged(ByVal Sender As Object, ByVal e As EventArgs) Implements IDataChangeEvent.DataChanged
+        Public Img As Image = New Bitmap(64, 48)
+        Public Property Name As String = "gamma" Implements INameable.Name
+        Public Function GetPreviewImage() As Image Implements IMidRange.IGetBitmapBase.GetPreviewImage
+            Return Img
+        End Function
+        Public Sub Change(ByVal i As Image)
+            Img = i
+            RaiseEvent DataChanged(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ImageViewerStacksThumbnailsAndReportsTheItemUnderThePointer()
+        Dim iv As New ImageViewer With {.Size = New Size(300, 160), .AllowDeletions = ImageViewer.EAllowDeletions.All}
+        Using frm = Shown(iv)
+            Dim log As New List(Of String)
+            AddHandler iv.ItemAdded, Sub(s, e) log.Add("added " & CType(e.Item, ImageItem).Description & " " & e.Obj.ToString)
+            AddHandler iv.ItemFocused, Sub(s, e) log.Add("focused " & e.Obj.ToString)
+            AddHandler iv.ItemSelected, Sub(s, e) log.Add("selected " & e.Obj.ToString)
+            AddHandler iv.ItemRemoved, Sub(s, e) log.Add("removed " & CType(e.Item, ImageItem).Description & " " & e.Obj.ToString)
+            AddHandler iv.ItemsCleared, Sub(s, e) log.Add("cleared")
+            Dim pic As New Picture
+            iv.Add("a", New Bitmap(64, 48), "alpha")
+            iv.Add("b", New Bitmap(64, 48), "beta")
+            iv.Add(pic)
+            Assert.Equal(1, SelectedSubscriptions(iv))
+            Assert.Equal({New Rectangle(10, 5, 64, 48), New Rectangle(10, 74, 64, 48), New Rectangle(10, 143, 64, 48)}, iv.Items.Select(Function(i) i.Rectangle))
+            Assert.Equal({"added alpha a", "added beta b", "added gamma " & pic.ToString}, log)
+
+            ' The items overflow the 160 px control: scrolling moves them up.
+            Dim bar = CType(Member(iv, "VScrollBar1"), CYSANEX.Controls.VScrollBar)
+            Assert.True(bar.Visible)
+            bar.Increment()
+            Assert.True(iv.Items(0).Y < 5)
+            bar.Decrement()
+
+            log.Clear()
+            Raise(iv, "OnMouseClick", Click(20, 150))
+            Raise(iv, "OnMouseClick", Click(20, 10))
+            Raise(iv, "OnMouseDoubleClick", Click(20, 80))
+            Assert.Equal({"focused " & pic.ToString, "focused a", "selected b"}, log)
+            Assert.Equal("a", iv.GetSelectedObject)
+
+            Raise(iv, "OnMouseMove", Click(20, 80))
+            Assert.Equal("beta", CType(Member(iv, "intToolTipText"), ToolTipText).Text)
+
+            Dim img As New Bitmap(64, 48)
+            pic.Change(img)
+            Assert.Same(img, iv.Item(pic).Image)
+
+            log.Clear()
+            Raise(iv, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+            Assert.Equal({"removed alpha a"}, log)
+            iv.SelectItem(pic)
+            iv.Remove("b")
+            Assert.Null(iv.GetSelectedObject)
+            iv.Clear()
+            Assert.Equal({"removed alpha a", "removed beta b", "cleared"}, log)
+            Assert.Equal(0, iv.Count)
+            Assert.Null(iv.GetSelectedObject)
+        End Using
+    End Sub
+
+End Class
