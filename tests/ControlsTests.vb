@@ -103,4 +103,53 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CategorizedListGroupsItemsCollapsesAndHandsOnTheCallersObject()
+        Dim lst As New CategorizedList With {.Size = New Size(200, 80), .GroupColor = Color.Red}
+        Using frm = Shown(lst)
+            Dim log As New List(Of String)
+            AddHandler lst.ItemFocused, Sub(s, e) log.Add("focused " & e.Obj.ToString)
+            AddHandler lst.ItemSelected, Sub(s, e) log.Add("selected " & e.Obj.ToString)
+            lst.Add("fruit")
+            lst.Add("apple!", "apple", "fruit")
+            lst.Add("carrot!", "carrot", "veg")
+            lst.Add("pear!", "pear", "fruit")
+            lst.Add("veg")
+            Dim groups = CType(Member(lst, "intItems"), BVHashTable).Values.Cast(Of ItemGroup).ToArray
+            Dim sub1 As New ListItemGroup(lst, "dried")
+            sub1.Add(New ListItem(lst, "fig"))
+            MessageManager.Send(Me, New MessageEventArgs("relayed once", MessageEventArgs.EMessageType.Information))
+            Assert.Equal(0, New ListItem(lst, "dried").CompareTo(sub1))
+            Assert.Equal(1, SelectedSubscriptions(lst))
+            ' Rows are 20 px: a header, then the items; the second group follows the first.
+            Assert.Equal({"fruit", "veg"}, groups.Select(Function(g) g.Name))
+            Assert.Equal({1, 63}, groups.Select(Function(g) g.Y))
+
+            Dim bar = CType(Member(lst, "VScrollBar1"), CYSANEX.Controls.VScrollBar)
+            Assert.True(bar.Visible)
+            bar.Increment()
+            Assert.Equal(58, groups(1).Y)
+
+            Raise(lst, "OnMouseClick", Click(50, 85))
+            Raise(lst, "OnMouseDoubleClick", Click(50, 45))
+            Assert.Equal({"focused carrot!", "selected pear!"}, log)
+            Assert.Equal("carrot!", groups(1).InnerObject)
+            lst.Height = 120
+            Assert.False(bar.Visible)
+            lst.Height = 80
+
+            ' The +/- button of the first header collapses it and the group below moves up.
+            Raise(lst, "OnMouseClick", Click(5, 3))
+            Assert.False(bar.Visible)
+            Assert.Equal({1, 22}, groups.Select(Function(g) g.Y))
+            ' Headers in GroupColor; the left strip of a group ends with it.
+            Using bmp As New Bitmap(200, 80), g = Graphics.FromImage(bmp)
+                Raise(lst, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 200, 80)))
+                Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(150, 10).ToArgb)
+                Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(5, 60).ToArgb)
+                Assert.NotEqual(Color.Red.ToArgb, bmp.GetPixel(5, 75).ToArgb)
+            End Using
+        End Using
+    End Sub
+
 End Class

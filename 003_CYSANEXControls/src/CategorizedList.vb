@@ -97,11 +97,16 @@ Public Class CategorizedList
         Else
             myGroup = New ItemGroup(Me, Category)
             intItems.Add(Category, myGroup)
+            AddHandler myGroup.OnExpand, AddressOf Me.CaptureExpand
+            AddHandler myGroup.ItemFocused, AddressOf Me.On_GroupFocused
+            AddHandler myGroup.Selected, AddressOf Me.On_GroupSelected
+            CaptureExpand(Me, EventArgs.Empty)
         End If
     End Sub
     Public Sub Add(ByVal o As Object, ByVal Description As String, ByVal Category As String)
         Dim myGroup As ItemGroup
         Dim Item As New ListItem(Me, Description)
+        Item.objPtr = o
         ' Items create their category when it is missing, so Add(Category) never needs to be
         ' called first.
         If Not intItems.Contains(Category) Then
@@ -109,6 +114,7 @@ Public Class CategorizedList
         End If
         myGroup = CType(intItems.Item(Category), ItemGroup)
         myGroup.Add(Item)
+        CaptureExpand(Me, EventArgs.Empty)
     End Sub
     Protected Overloads Overrides Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim IT As ItemBase
@@ -141,16 +147,30 @@ Public Class CategorizedList
             g.Clear()
             RemoveHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
             RemoveHandler g.OnExpand, AddressOf Me.CaptureExpand
+            RemoveHandler g.ItemFocused, AddressOf Me.On_GroupFocused
+            RemoveHandler g.Selected, AddressOf Me.On_GroupSelected
         Next
         intItems.Clear()
     End Sub
-    Protected Sub On_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Protected Sub On_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         CheckScrollBar()
     End Sub
     Protected Sub CaptureExpand(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Scroll bar state is settled first because item positions depend on the scroll value.
         CheckScrollBar()
         UpdatePositions()
+    End Sub
+
+    ''' <summary>
+    ''' A click or double-click on an item reaches ItemFocused or ItemSelected with the object given
+    ''' to Add, which the item's group holds as InnerObject. Groups also pass on selections made
+    ''' elsewhere under the sender that made them; only those a group sends itself are taken.
+    ''' </summary>
+    Protected Sub On_GroupFocused(ByVal sender As Object, ByVal e As System.EventArgs)
+        RaiseItemFocused(Me, New ItmEventArgs(CType(sender, ItemBase), CType(sender, ItemGroup).InnerObject))
+    End Sub
+    Protected Sub On_GroupSelected(ByVal sender As Object, ByVal e As System.EventArgs)
+        If TypeOf sender Is ItemGroup Then RaiseItemSelected(Me, New ItmEventArgs(CType(sender, ItemBase), CType(sender, ItemGroup).InnerObject))
     End Sub
 
 End Class

@@ -158,19 +158,16 @@ Public Class ItemGroup
     Public Sub Add(ByVal itm As ListItem)
         AList.Add(itm)
         itm.ParentGroup = Me
-        ' This subscribes once per added item, so the relay can be attached several times.
-        ' Clear removes one subscription per item to keep the count balanced.
-        AddHandler MessageManager.SendMessage, AddressOf RaiseSendMessage 'repass to the form
         AddHandler itm.Selected, AddressOf On_SomeSelected
+        AddHandler itm.ItemFocused, AddressOf On_ItemFocused
     End Sub
 
     Public Sub Clear()
         Dim itm As ListItem
         For i As Integer = 0 To AList.Count - 1
             itm = CType(AList(i), ListItem)
-            ' One removal per item mirrors the one subscription per item made in Add.
-            RemoveHandler MessageManager.SendMessage, AddressOf RaiseSendMessage
             RemoveHandler itm.Selected, AddressOf On_SomeSelected
+            RemoveHandler itm.ItemFocused, AddressOf On_ItemFocused
         Next i
         ' Cleared only after the loop, because the loop reads the items from AList.
         AList.Clear()
@@ -185,7 +182,7 @@ Public Class ItemGroup
             CType(AList(i), ItemBase).Y = yPos
             yPos += CType(AList(i), ItemBase).Height
         Next
-        intRect.Height = yPos + 2
+        intRect.Height = yPos - intRect.Y + 2
     End Sub
 
     Public Overrides Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs)
@@ -211,10 +208,16 @@ Public Class ItemGroup
     End Sub
 
     ''' <summary>
-    ''' Selected events from items are passed on with the group itself as sender.
+    ''' Selected and ItemFocused events from items are passed on with the group itself as sender,
+    ''' after InnerObject takes the item's object.
     ''' </summary>
     Protected Sub On_SomeSelected(ByVal sender As Object, ByVal e As EventArgs)
+        intSelectedObj = CType(sender, ListItem).objPtr
         OnSomeSelected(Me, e)
+    End Sub
+    Protected Sub On_ItemFocused(ByVal sender As Object, ByVal e As EventArgs)
+        intSelectedObj = CType(sender, ListItem).objPtr
+        RaiseItemFocused(Me, e)
     End Sub
 
     ''' <summary>

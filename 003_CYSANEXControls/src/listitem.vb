@@ -9,6 +9,10 @@ Partial Public Class ListItem
 
     Protected intName As String
     Protected intParentGroup As ItemGroup
+    ''' <summary>
+    ''' The object given to CategorizedList.Add, handed on when the item is clicked.
+    ''' </summary>
+    Public Property objPtr As Object
 
     ''' <summary>
     ''' Initialize is called from this constructor, so an override runs before the derived

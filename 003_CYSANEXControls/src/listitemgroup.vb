@@ -24,6 +24,7 @@ Public Class ListItemGroup
     ''' Runs from the ListItem constructor. Sizes come from the ParentControl argument.
     ''' </summary>
     Protected Overrides Sub Initialize(ByVal ParentControl As CategorizedList, ByVal MemberName As String)
+        intName = MemberName
         AList = New BVArrayList
         intExpanded = True
         intBVButton = New BVButton(intParentControl, New Point(0, 0), New Bitmap(Me.GetType, "Plus.bmp"), New Bitmap(Me.GetType, "Minus.bmp")) 'plus
@@ -119,21 +120,11 @@ Public Class ListItemGroup
         End Get
     End Property
 
-    ''' <summary>
-    ''' Only the message relay is hooked, once per item. Clear removes the same number of
-    ''' subscriptions.
-    ''' </summary>
     Public Sub Add(ByVal itm As ListItem)
         AList.Add(itm)
-        AddHandler MessageManager.SendMessage, AddressOf RaiseSendMessage 'repass to the form
     End Sub
 
     Public Sub Clear()
-        ' Iterates over a snapshot array, removing one relay subscription per item before the
-        ' list is emptied.
-        For Each itm As ListItem In AList.ToArray
-            RemoveHandler MessageManager.SendMessage, AddressOf RaiseSendMessage
-        Next
         AList.Clear()
     End Sub
 
@@ -163,7 +154,7 @@ Public Class ListItemGroup
             CType(AList(i), ItemBase).Y = yPos
             yPos += CType(AList(i), ItemBase).Height
         Next
-        intRect.Height = yPos + 2
+        intRect.Height = yPos - intRect.Y + 2
     End Sub
 
     Protected WithEvents intBVButton As BVButton
