@@ -152,4 +152,85 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub InteliSensePopsUpByItsTargetAndReportsTheRowPressed()
+        Dim txt As New TextBox With {.Location = New Point(10, 10)}
+        Using frm = Shown(txt), isense As New InteliSense With {.Size = New Size(150, 50)}
+            Dim icon As New Bitmap(20, 20)
+            Using g = Graphics.FromImage(icon)
+                g.Clear(Color.Red)
+            End Using
+            Dim picked As New List(Of Object)
+            AddHandler isense.ItemSelected, Sub(s, e) picked.Add(e.Obj)
+            isense.Parent = txt
+            isense.Top = 25
+            isense.Left = 5
+            isense.Add("sin(", "sin", icon)
+            isense.Add("cos(", "cos")
+            isense.Add(New CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer With {.FunctionStringComparer = "tan("}, "tan")
+            Assert.Equal(1, SelectedSubscriptions(isense))
+            Assert.Equal({1, 21, 41}, isense.Items.Select(Function(i) i.Y))
+
+            isense.Show()
+            Application.DoEvents()
+            Dim pop = isense.FindForm()
+            Assert.IsType(Of PopUpForm)(pop)
+            Assert.True(pop.Visible)
+            Assert.Equal(txt.PointToScreen(New Point(5, 25)), pop.Location)
+            Assert.Equal(isense.Size, pop.ClientSize)
+
+            Assert.True(isense.SelectItem("c"))
+            Assert.True(isense.SelectItem("t"))
+            Assert.Equal({False, False, True}, isense.Items.Select(Function(i) i.IsSelected))
+
+            Raise(isense, "OnMouseDown", Click(30, 25))
+            Assert.Equal({"cos("}, picked)
+            ' The text of a row with an icon starts right of the icon.
+            Using bmp As New Bitmap(150, 50), g = Graphics.FromImage(bmp)
+                Raise(isense, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 150, 50)))
+                For x = 4 To 20
+                    For y = 4 To 18
+                        Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(x, y).ToArgb)
+                    Next
+                Next
+            End Using
+
+            isense.Hide()
+            Assert.False(pop.Visible)
+            isense.Clear()
+            Assert.Empty(isense.Items)
+            Assert.Equal(0, CType(Member(isense, "Hash"), Hashtable).Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FunctionDialogOpensTheListOnSpaceDotAndPutsThePickInItsPlace()
+        Using dlg As New FunctionDialog
+            dlg.Add("sin(", "sin", Nothing)
+            dlg.Add("cos(", "cos", Nothing)
+            dlg.Show()
+            Application.DoEvents()
+            dlg.Expresion = "y"
+            Assert.False(dlg.IntelliSense.Visible)
+            dlg.Expresion = "y ."
+            Assert.True(dlg.IntelliSense.Visible)
+            Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 5))
+            Assert.Equal("ysin(", dlg.Expresion)
+            Assert.False(dlg.IntelliSense.Visible)
+
+            ' Typing after the trigger selects; a pick then is added after the typed text.
+            dlg.Expresion = "y ."
+            dlg.Expresion = "y .c"
+            Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
+            Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 25))
+            Assert.Equal("y .ccos(", dlg.Expresion)
+            Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
+
+            dlg.Expresion = "y ."
+            Assert.True(dlg.IntelliSense.Visible)
+            Raise(dlg, "OnClick", EventArgs.Empty)
+            Assert.False(dlg.IntelliSense.Visible)
+        End Using
+    End Sub
+
 End Class

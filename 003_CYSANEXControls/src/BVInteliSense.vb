@@ -24,6 +24,18 @@ Imports CYSANEX.Core
     End Sub
 
     ''' <summary>
+    ''' Runs once, from the base constructor: the item list and the pop-up form that holds this
+    ''' control.
+    ''' </summary>
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        AList = New CYSANEX.Core.BVArrayList
+        intPopUpFrm = New CYSANEX.Controls.PopUpForm
+        intPopUpFrm.Controls.Add(Me)
+        intPopUpFrm.ClientSize = Me.Size
+    End Sub
+
+    ''' <summary>
     ''' This hook runs when the target control is disposed. It is empty here.
     ''' </summary>
     Protected Overridable Sub DeInitialize()
@@ -192,15 +204,17 @@ Imports CYSANEX.Core
     End Sub
 
     ''' <summary>
-    ''' Every stored object must be a BuitlInFunctionContainer, or the cast throws. The first
-    ''' name matching ItemName as a prefix is selected. Wildcard characters in ItemName act as
-    ''' Like patterns. Case handling follows Option Compare. An empty ItemName matches the first
-    ''' entry, and no match returns False.
+    ''' The first row whose text matches ItemName as a prefix is selected, and no other. Wildcard
+    ''' characters in ItemName act as Like patterns. Case handling follows Option Compare. An empty
+    ''' ItemName matches the first entry, and no match returns False.
     ''' </summary>
     Public Function SelectItem(ByVal ItemName As String) As Boolean
         Dim I As Int32
         For I = 0 To AList.Count - 1
-            Dim str As String = CType(Hash.Item(AList.Item(I)), CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer).FunctionStringComparer
+            CType(AList.Item(I), ListItemBase).IsSelected = False
+        Next I
+        For I = 0 To AList.Count - 1
+            Dim str As String = CType(AList.Item(I), ListItemBase).Description
             If str Like ItemName & "*" Then
                 CType(AList.Item(I), ListItemBase).IsSelected = True
                 Refresh()
@@ -270,6 +284,7 @@ Imports CYSANEX.Core
             End With
         Next i
         AList.Clear()
+        Hash.Clear()
     End Sub
 #End Region
 
@@ -347,7 +362,7 @@ Imports CYSANEX.Core
     ''' The scroll bar is checked first, then the form's client area is matched to this
     ''' control's size and items are repositioned.
     ''' </summary>
-    Protected Sub On_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles intPopUpFrm.Resize
+    Protected Sub On_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         CheckScrollBar()
         If Not intPopUpFrm Is Nothing Then intPopUpFrm.ClientSize = Me.Size
         UpdatePositions()
@@ -494,7 +509,7 @@ End Class
         Dim s As SizeF = p.Graphics.MeasureString(text, intFont)
         ' The text is centred vertically. For example, Y=20, height 16 and text height 13 give
         ' 20+8-6.5 = 21.5.
-        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + 1, CSng(b.Y + 0.5 * b.Height - 0.5 * s.Height))
+        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + left, CSng(b.Y + 0.5 * b.Height - 0.5 * s.Height))
         p.Graphics.DrawRectangle(intPen, rect)
     End Sub
 

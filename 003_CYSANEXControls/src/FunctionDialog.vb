@@ -75,6 +75,8 @@ Imports System.Windows.Forms
 
     Protected Sub CaptureIntelliSense(ByVal sender As Object, ByVal e As ItmEventArgs) Handles ISense.ItemSelected
         If TypeOf (e.Obj) Is String Then
+            ' Hidden first, so the TextChanged below does not search the list again.
+            ISense.Hide()
             Dim str As String = Microsoft.VisualBasic.Right(txtExpresion.Text, 2)
             ' This uses the same trigger replacement as the editor: a trailing " ." is dropped
             ' before the text is added.
@@ -86,7 +88,6 @@ Imports System.Windows.Forms
             End If
             Dim j As Int32 = Len(txtExpresion.Text)
             txtExpresion.SelectionStart = j
-            ISense.Hide()
         Else
             System.Diagnostics.Debugger.Break()
         End If
