@@ -233,4 +233,27 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EditorOpensTheListInItsTextBoxAndWritesThePick()
+        Dim ed As New Editor
+        Using frm = Shown(ed)
+            ed.Add(New CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer With {.FunctionStringComparer = "sin("}, "sin", Nothing)
+            ed.Add(New CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer With {.FunctionStringComparer = "Items", .OperatorType = CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer.EOperatorType.PropertyCollection}, "Items", Nothing)
+            ed.Add("pi", "pi", Nothing)
+            Dim txt = CType(Member(ed, "txtEditor"), TextBox)
+            txt.Text = "y ."
+            Assert.True(ed.IntelliSense.Visible)
+            Raise(ed.IntelliSense, "OnMouseDown", Click(30, 5))
+            Assert.Equal("y .sin()", txt.Text)
+            Assert.Equal(7, txt.SelectionStart)
+            Assert.False(ed.IntelliSense.Visible)
+            txt.Text &= " ."
+            Raise(ed.IntelliSense, "OnMouseDown", Click(30, 45))
+            txt.Text &= " ."
+            Raise(ed.IntelliSense, "OnMouseDown", Click(30, 25))
+            Assert.Equal("y .sin()pi .Items", txt.Text)
+            Assert.False(ed.IntelliSense.Visible)
+        End Using
+    End Sub
+
 End Class
