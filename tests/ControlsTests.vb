@@ -256,4 +256,95 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DialogOkAndCancelSetResultAndHide()
+        Using dlg As New Dialog With {.Explanation = "Name", .Expresion = "x"}
+            Dim seen As New List(Of String)
+            AddHandler dlg.BeforeClose, Sub(s, e) seen.Add(dlg.Result.ToString & " " & dlg.Visible)
+            dlg.Show()
+            dlg.AcceptButton.PerformClick()
+            Assert.False(dlg.Visible)
+            dlg.Show()
+            dlg.CancelButton.PerformClick()
+            Assert.False(dlg.Visible)
+            Assert.Equal({"OK True", "Cancel True"}, seen)
+            Assert.Equal("x", dlg.Expresion)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ColorComboBoxListsNamedColoursWithASwatch()
+        Dim cb As New ColorComboBox
+        Using frm = Shown(cb)
+            Assert.Equal([Enum].GetNames(GetType(KnownColor)), cb.Items.Cast(Of String))
+            Dim dropped As Integer
+            AddHandler cb.DropDown, Sub(s, e) dropped += 1
+            Raise(cb, "OnDropDown", EventArgs.Empty)
+            Assert.Equal(1, dropped)
+            cb.SelectedColor = Color.Red
+            Assert.Equal(Color.Red, cb.SelectedColor)
+            Using bmp As New Bitmap(100, 20), g = Graphics.FromImage(bmp)
+                Raise(cb, "OnDrawItem", New DrawItemEventArgs(g, cb.Font, New Rectangle(0, 0, 100, 20), cb.SelectedIndex, DrawItemState.None))
+                Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(8, 8).ToArgb)
+            End Using
+            cb.SelectedColor = Color.FromArgb(1, 2, 3)
+            Assert.Equal(MessageEventArgs.EMessageType.Error, MessageManager.Message(cb).MessageType)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FontComboBoxListsEachInstalledFamilyOnce()
+        Dim fc As New FontComboBox
+        Using frm = Shown(fc)
+            Assert.Equal(FontFamily.Families.Select(Function(f) f.Name).Distinct, fc.Items.Cast(Of String))
+            fc.SelectedIndex = 1
+            Assert.Equal(fc.Items(1), fc.Text)
+            Using bmp As New Bitmap(200, 20), g = Graphics.FromImage(bmp)
+                Dim m As New MeasureItemEventArgs(g, 1, 0)
+                Raise(fc, "OnMeasureItem", m)
+                Assert.InRange(m.ItemHeight, 1, 20)
+                Raise(fc, "OnDrawItem", New DrawItemEventArgs(g, fc.Font, New Rectangle(0, 0, 200, m.ItemHeight), 1, DrawItemState.None))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AdvNumericUpDownTakesSuffixedTextStepsAndClamps()
+        Dim ud As New AdvNumericUpDown
+        Using frm = Shown(ud)
+            Raise(ud, "OnClick", EventArgs.Empty)
+            Dim box = CType(Member(ud, "TxtBx1"), TextBox)
+            Assert.True(box.Visible)
+            box.Text = "50m"
+            Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.False(box.Visible)
+            Assert.Equal(0.05, ud.Value, 6)
+
+            ud.Value = 10
+            Raise(Member(ud, "BvBtnUp"), "OnClick", EventArgs.Empty)
+            Assert.Equal(11, ud.Value)
+            ud.StepType = TypeOfIncrement.PowerOf2
+            Raise(Member(ud, "BvBtnUp"), "OnClick", EventArgs.Empty)
+            Assert.Equal(16, ud.Value)
+
+            ud.Value = 500
+            Assert.Equal(100, ud.Value)
+            ud.Increment = "2K"
+            ud.Maximum = "-5"
+            ud.Value = 0
+            Assert.Equal(-5, ud.Value)
+            ud.Value = -3000
+            Assert.Equal(-2005, ud.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DsgVisorXYIsAPlainPanelOnAForm()
+        Dim v As New DsgVisorXY
+        Using frm = Shown(v)
+            Assert.Equal(New Size(320, 312), v.Size)
+            Assert.True(v.Visible)
+        End Using
+    End Sub
+
 End Class

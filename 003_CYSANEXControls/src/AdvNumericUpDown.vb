@@ -149,7 +149,7 @@ Public Class AdvNumericUpDown
                 SendMessage()
             Else
                 ' The mirror rule: a Maximum at or below Min moves Min one increment below it.
-                If valTmp <= Min Then Min = (valTmp - Increment)
+                If valTmp <= Min Then Min = (valTmp - IntIncrement)
                 Max = valTmp
             End If
         End Set

@@ -122,6 +122,7 @@ Public Class ColorComboBox
     Protected Overrides Sub OnDropDown(ByVal e As EventArgs)
         ' The widest measured name plus 30 px leaves room for the swatch and a margin.
         DropDownWidth = maxwid + 30
+        MyBase.OnDropDown(e)
     End Sub
 
     Protected intBrush As SolidBrush

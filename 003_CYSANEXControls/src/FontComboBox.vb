@@ -62,9 +62,9 @@ Public Class FontComboBox
 
         Items.Clear()
         For Each f In System.Drawing.FontFamily.Families
+            ' A name shared by two installed families is listed once, with the first of them.
+            If Htbl.Contains(f.Name) Then Continue For
             Items.Add(f.Name)
-            ' Hashtable.Add throws on a repeated key; Initialize creates a fresh table before each
-            ' Populate.
             Htbl.Add(f.Name, f)  'add it to the hash table
         Next
         ' Preselects the first font so the box does not start empty.
