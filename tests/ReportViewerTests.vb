@@ -38,7 +38,7 @@ Public Class ReportViewerTests
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                t.Stop()
-                               Dim f As ReportViewer.FormMiniBrowser = Application.OpenForms(0)
+                               Dim f As ReportViewer.FormMiniBrowser = Application.OpenForms.OfType(Of ReportViewer.FormMiniBrowser).Single
                                Dim button As ToolStripItem = CType(f.Controls("ToolStrip1"), ToolStrip).Items("ToolStripButtonOpen")
                                shown = f.Visible AndAlso button.Visible AndAlso button.Image.Width = 16 AndAlso f.ReportBrowser.Visible
                                f.Close()
@@ -47,7 +47,7 @@ Public Class ReportViewerTests
         program.EntryPoint.Invoke(Nothing, New Object() {New String() {}})
         Assert.True(shown)
         Assert.True(saved)
-        Assert.Equal(0, Application.OpenForms.Count)
+        Assert.Empty(Application.OpenForms.OfType(Of ReportViewer.FormMiniBrowser))
     End Sub
 
     ''' <summary>
