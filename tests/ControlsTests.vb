@@ -100,6 +100,8 @@ Public Class ControlsTests
             Assert.Equal({"removed alpha a", "removed beta b", "cleared"}, log)
             Assert.Equal(0, iv.Count)
             Assert.Null(iv.GetSelectedObject)
+            iv.Add("x", img) : iv.Add("y", img)
+            Assert.Null(iv.GetSelectedObject)
         End Using
     End Sub
 

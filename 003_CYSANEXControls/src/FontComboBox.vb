@@ -62,7 +62,8 @@ Public Class FontComboBox
 
         Items.Clear()
         For Each f In System.Drawing.FontFamily.Families
-            ' A name shared by two installed families is listed once, with the first of them.
+            ' A name shared by two installed families is listed once, with the first of them;
+            ' Initialize creates a fresh table before each Populate.
             If Htbl.Contains(f.Name) Then Continue For
             Items.Add(f.Name)
             Htbl.Add(f.Name, f)  'add it to the hash table

@@ -341,6 +341,7 @@ Imports GraphicsObjects
         Next
         AList.Clear()
         HTbl.Clear()
+        intSelectedItm = -1
 
         CheckScrollBar()
         Me.Refresh()

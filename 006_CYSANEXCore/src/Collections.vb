@@ -2,7 +2,6 @@
 ''' A hashtable that keeps its entries in insertion order: Item(key) finds an entry by key and
 ''' Item(index) gives the entry at that position.
 ''' </summary>
-<Serializable()> _
 Public Class BVHashTable
     Inherits System.Collections.Specialized.OrderedDictionary
 End Class
@@ -10,7 +9,6 @@ End Class
 ''' <summary>
 ''' The ArrayList that the lists of the controls keep their items in.
 ''' </summary>
-<Serializable()> _
 Public Class BVArrayList
     Inherits ArrayList
 End Class

@@ -2,7 +2,6 @@
 ''' A shared source of ids: Increment advances it and returns the new value, Count gives the
 ''' current one.
 ''' </summary>
-<Serializable()> _
 Public Class Counter
     Protected intCount As Long
 

@@ -2,7 +2,6 @@
 ''' A plain IDescribible: the brief description falls back to the name, the description to the
 ''' brief one.
 ''' </summary>
-<Serializable()> _
 Public Class DescribibleBase
     Implements IDescribible
     Protected intName As String
