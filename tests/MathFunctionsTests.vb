@@ -44,6 +44,10 @@ Public Class MathFunctionsTests
         p.Real = 0 : Near(p, 0, 4)
         p = New ComplexUndefinied(New ComplexPolar(5, System.Math.Atan2(4, 3)))
         p.Imaginary = 0 : Near(p, 3, 0)
+        ' An angle read in degrees still divides, roots and projects in radians.
+        Dim d As ComplexUndefinied = C(0, 2) : d.AngleType = EAngleType.Degree
+        Near(d / C(1, 1), 1, 1) : Near(1 / d, 0, -0.5) : Near(BVMathFunctions.Division(d, C(1, 1)), 1, 1)
+        Near(BVMathFunctions.Sqr(d), 1, 1) : Near(BVMathFunctions.Real(d), 0, 0)
     End Sub
 
     <Fact>
@@ -164,6 +168,14 @@ Public Class MathFunctionsTests
         Try
             Assert.Equal("4.7m", BVStrMath.Multiplos(0.0047, 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas))
             Assert.Equal("-12.34K", BVStrMath.Multiplos(-12345, 2, BVStrMath.TypeOfDecimales.TDecimales))
+            ' No figure is lost to binary noise, in any band nor in RoundNumber.
+            Dim v() As Double = {0.0033, 0.0018, 4.7, 8.2, 0.0000033, 0.0056, 0.0029, 0.0000000047, 4.7E-12, 6.8E-15, 2.2E-16, 8200000000.0}
+            Dim t() As String = {"3.3m", "1.8m", "4.7", "8.2", "3.3u", "5.6m", "2.9m", "4.7n", "4.7p", "6.8f", "220a", "8.2G"}
+            For i As Integer = 0 To v.Length - 1
+                Assert.Equal(t(i), BVStrMath.Multiplos(v(i), 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas))
+            Next
+            Assert.Equal("3.3m", BVStrMath.Multiplos(0.0033, 2, BVStrMath.TypeOfDecimales.TDecimales))
+            Assert.Equal(0.0029, BVMathFunctions.RoundNumber(0.0029, 2))
         Finally
             System.Threading.Thread.CurrentThread.CurrentCulture = old
         End Try

@@ -1,8 +1,7 @@
 Imports System.ComponentModel
 
 ' Math jobs M11-M18: ranges and areas, regions, grid, parameters, singularities, points.
-' Round trips go through SerializableBlock.Serialize and DeSerialize with the bytes padded by one,
-' as DeSerialize reads one byte short (mended apart in Core).
+' Round trips go through SerializableBlock.Serialize and DeSerialize.
 Public Class MathStructuresTests
 
     <RealVariableIsMain(VariableMain.Imaginary)> Private Class Marked : Implements ICalcU
@@ -14,9 +13,7 @@ Public Class MathStructuresTests
     End Class
 
     Private Shared Function RoundTrip(ByVal o As SerializableBlock) As SerializableBlock
-        Dim b() As Byte = SerializableBlock.Serialize(o)
-        ReDim Preserve b(b.Length)
-        Return SerializableBlock.DeSerialize(b)
+        Return SerializableBlock.DeSerialize(SerializableBlock.Serialize(o))
     End Function
 
     <Fact> Public Sub M11_RangesAreasAndConverters()
@@ -30,7 +27,7 @@ Public Class MathStructuresTests
         Assert.Equal(New RectangleF(1.5!, 2, 1, 3), New Areaf("(1.5;2.5) : (2;5)").ToRectangleF)
         Dim rc = TypeDescriptor.GetConverter(GetType(Range))
         Assert.Equal(New RangeF(1, 2), rc.ConvertFrom("(1;2)"))
-        Assert.Equal("(1;2)", rc.ConvertToString(New RangeF(2, 1)))
+        Assert.Equal("(1;2)", rc.ConvertToString(New RangeF(2, 1))) : Assert.Equal("(1;2)", rc.ConvertToString(New Range(1, 2)))
         Dim ac = TypeDescriptor.GetConverter(GetType(Area))
         Assert.Equal("(1;2) : (3;4)", ac.ConvertToString(ac.ConvertFrom("(1;2) : (3;4)")))
         Dim afc = TypeDescriptor.GetConverter(GetType(Areaf))
@@ -47,8 +44,11 @@ Public Class MathStructuresTests
     <Fact> Public Sub M13_GridSnapsToItsSpacing()
         Dim g As New GridBase(0.01!, 0.01!)
         Assert.Equal(1.23!, g.ConvertX(1.2345!), 5) : Assert.Equal(-4.56!, g.ConvertY(-4.5678!), 5)
+        Assert.Equal(123.45!, g.ConvertX(123.45!), 3) : Assert.Equal(1.23!, g.ConvertX(1.23!), 5)
         g.GridUp()
-        Assert.Equal(1.2!, g.ConvertX(1.2345!), 5)
+        Assert.Equal(1.2!, g.ConvertX(1.2345!), 5) : Assert.Equal(-7.7!, g.ConvertX(-7.77!), 5)
+        g = New GridBase(10, 10)
+        Assert.Equal(10.0!, g.ConvertX(12.3!)) : Assert.Equal(1230.0!, g.ConvertY(1234))
     End Sub
 
     <Fact> Public Sub M14_ParametersNamesEventsAndSerialization()

@@ -1188,7 +1188,7 @@ Public NotInheritable Class BVMathFunctions
 
             ' For (2i) / (1 + i): modulus 2 / sqrt(2) = sqrt(2), angle Pi/2 - Pi/4 = Pi/4, so the
             ' result is 1 + i.
-            ComPolar2 = New ComplexPolar(Z1.Module / Z2.Module, Z1.Angle - Z2.Angle)
+            ComPolar2 = New ComplexPolar(Z1.Module / Z2.Module, Z1.Polar.Angulo - Z2.Polar.Angulo)
 
             Division.Polar = ComPolar2
 
@@ -1205,7 +1205,7 @@ Public NotInheritable Class BVMathFunctions
                              ComplexUndefinied
         ' Square root of the modulus and half of the angle. With Angle = Pi, -4 gives 2i.
         Sqr.Module = System.Math.Sqrt(Z1.Module)
-        Sqr.Angle = Z1.Angle / 2
+        Sqr.Angle = Z1.Polar.Angulo / 2
     End Function
     ' En la propiedad Fase de Complejo
     Public Shared Function Angle(ByVal SValue As ComplexUndefinied) As _
@@ -1280,7 +1280,7 @@ Public NotInheritable Class BVMathFunctions
     End Function
 
     Public Shared Function Real(ByVal Z1 As ComplexUndefinied) As ComplexUndefinied
-        Real.Real = Z1.Module * System.Math.Cos(Z1.Angle)
+        Real.Real = Z1.Module * System.Math.Cos(Z1.Polar.Angulo)
         Real.Imaginary = 0
     End Function
 
@@ -1654,13 +1654,13 @@ Public NotInheritable Class BVMathFunctions
                 przn = System.Math.Pow(10, Vabs10)
                 ' Below 1: 0.01234 with NroDec = 2 has Vabs10 = 1, giving Int(12.34) / 10 / 100 =
                 ' 0.012.
-                lx = Int(Vabs * przn * zn) / przn / zn
+                lx = Int(CDec(Vabs * przn * zn)) / przn / zn
             Else
                 Vabs10 = Int(Vabs10)
                 przn = System.Math.Pow(10, Vabs10)
                 ' 1 and above: 1234.5 with NroDec = 2 has przn = 1000, giving Int(123.45) * 1000 /
                 ' 100 = 1230.
-                lx = Int(Vabs * zn / przn) * przn / zn
+                lx = Int(CDec(Vabs * zn / przn)) * przn / zn
             End If
             If Valor < 0 Then
 

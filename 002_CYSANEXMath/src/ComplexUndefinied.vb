@@ -435,14 +435,14 @@ Public Structure ComplexUndefinied
     ''' </summary>
     Public Overloads Shared Operator /(ByVal Z1 As ComplexUndefinied, ByVal Z2 As ComplexUndefinied) As ComplexUndefinied
         If Z2.Module <> 0 Then
-            Return New ComplexUndefinied(New ComplexPolar(Z1.Module / Z2.Module, Z1.Angle - Z2.Angle))
+            Return New ComplexUndefinied(New ComplexPolar(Z1.Module / Z2.Module, Z1.Polar.Angulo - Z2.Polar.Angulo))
         Else
             Return New ComplexUndefinied(Double.PositiveInfinity, Double.PositiveInfinity)
         End If
     End Operator
     Public Overloads Shared Operator /(ByVal R As Double, ByVal Z As ComplexUndefinied) As ComplexUndefinied
         If Z.Module <> 0 Then
-            Return New ComplexUndefinied(New ComplexPolar(R / Z.Module, -Z.Angle))
+            Return New ComplexUndefinied(New ComplexPolar(R / Z.Module, -Z.Polar.Angulo))
         Else
             Return New ComplexUndefinied(Double.PositiveInfinity, Double.PositiveInfinity)
         End If

@@ -46,13 +46,13 @@ Public Class GridBase
     End Sub
 
     Public Function ConvertX(ByVal x As Single) As Single
-        ' The rounding position comes from the rounded Log10 of the spacing. Example: dx 0.01
-        ' passes 2 to RoundNumber.
-        Return CSng(BVMathFunctions.RoundNumber(x, CInt(-System.Math.Log10(dx))))
+        ' A whole multiple of the spacing, toward zero; CDec takes both as the decimals they show,
+        ' so a value on the grid stays despite Single noise. Example: dx 0.1 gives -7.7 for -7.77.
+        Return CSng(Fix(CDec(x) / CDec(dx)) * CDec(dx))
     End Function
 
     Public Function ConvertY(ByVal y As Single) As Single
-        Return CSng(BVMathFunctions.RoundNumber(y, CInt(-System.Math.Log10(dy))))
+        Return CSng(Fix(CDec(y) / CDec(dy)) * CDec(dy))
     End Function
 
     Public Sub New(ByVal RangeX As Single, ByVal RangeY As Single, ByVal Factor As Single)

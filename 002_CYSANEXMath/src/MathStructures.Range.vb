@@ -214,6 +214,7 @@ Public Class RangeConverter
   Public Overrides Function ConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As System.Type) As Object
     If destinationType Is GetType(String) Then
       ' Writes Expresion, the "(min;max)" form that Parse reads back.
+      If TypeOf value Is Range Then Return CType(value, Range).Expresion
       Dim Rng_ As RangeF = CType(value, RangeF)
       Return Rng_.Expresion
     Else

@@ -150,7 +150,7 @@ End Enum
    ''' -18, and from 15 upward, it falls back to an exponent form.
    ''' </summary>
    Public Shared Function Multiplos(ByVal Valor As Double, ByVal CifrasSign As Integer, ByVal TypeOfCifres As TypeOfDecimales) As String
-      Dim num, num2, SigNum As Single
+      Dim num, num2, SigNum As Double
       Dim OrdenMag As Single
       Dim IntTmp As String
 
@@ -177,31 +177,31 @@ End Enum
 
       If SigNum < 1 Then
          If OrdenMag < -18 Then
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 10 ^ (-OrdenMag)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 10 ^ (-OrdenMag))) / num
             Multiplos = IntTmp & "E" & OrdenMag
 
          ElseIf OrdenMag < -15 Then 'Atto
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 1.0E+18!) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+18)) / num
             Multiplos = IntTmp & "a"
 
          ElseIf OrdenMag < -12 Then 'Femto
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 1.0E+15!) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+15)) / num
             Multiplos = IntTmp & "f"
 
          ElseIf OrdenMag < -9 Then 'Pico
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 1.0E+12!) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+12)) / num
             Multiplos = IntTmp & "p"
 
          ElseIf OrdenMag < -6 Then 'Nano 
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 1.0E+9!) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+9!)) / num
             Multiplos = IntTmp & "n"
 
          ElseIf OrdenMag < -3 Then   'Micro 
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 1000000!) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1000000!)) / num
             Multiplos = IntTmp & "u"
 
          ElseIf OrdenMag < 0 Then   'mili
-            IntTmp = Int(System.Math.Abs(SigNum) * num * 1000!) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1000!)) / num
             Multiplos = IntTmp & "m"
 
          Else
@@ -211,32 +211,32 @@ End Enum
 
       ElseIf OrdenMag < 3 Then
          If CifrasSign > 0 Then 
-            IntTmp = Int(SigNum * num) / num
+            IntTmp = Int(CDec(SigNum * num)) / num
          Else
             IntTmp = SigNum * 10 / 10
          End If
             Multiplos = IntTmp
       ElseIf OrdenMag < 6 Then 'kilo
-         IntTmp = Int(SigNum * num / 1000!) / num
+         IntTmp = Int(CDec(SigNum * num / 1000!)) / num
          Multiplos = IntTmp & "K"
 
       ElseIf OrdenMag < 9 Then ' Mega
-         IntTmp = Int(SigNum * num / 1000000!) / num
+         IntTmp = Int(CDec(SigNum * num / 1000000!)) / num
          Multiplos = IntTmp & "M"
 
       ElseIf OrdenMag < 12 Then 'giga
-         IntTmp = Int(SigNum * num / 1.0E+9!) / num
+         IntTmp = Int(CDec(SigNum * num / 1.0E+9!)) / num
          Multiplos = IntTmp & "G"
 
       ElseIf OrdenMag < 15 Then 'Tera
-         IntTmp = Int(SigNum * num / 1.0E+12!) / num
+         IntTmp = Int(CDec(SigNum * num / 1.0E+12)) / num
          Multiplos = IntTmp & "T"
 
       Else
 
          ' The mantissa is an integer scaled by num, so the exponent is lowered by CifrasSign to
          ' keep the value. "-" binds before "&", so the exponent is computed, not concatenated.
-         IntTmp = Int(System.Math.Abs(SigNum) * num * 10 ^ (-OrdenMag))
+         IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 10 ^ (-OrdenMag)))
          Multiplos = IntTmp & "E+" & OrdenMag - CifrasSign
 
       End If
