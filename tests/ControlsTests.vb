@@ -72,6 +72,9 @@ Public Class ControlsTests
             ' The items overflow the 160 px control: scrolling moves them up.
             Dim bar = CType(Member(iv, "VScrollBar1"), CYSANEX.Controls.VScrollBar)
             Assert.True(bar.Visible)
+            Assert.Equal(New Rectangle(284, 0, 16, 160), bar.Bounds)
+            iv.Width = 330
+            Assert.Equal(New Rectangle(314, 0, 16, 160), bar.Bounds)
             bar.Increment()
             Assert.True(iv.Items(0).Y < 5)
             bar.Decrement()
@@ -129,6 +132,7 @@ Public Class ControlsTests
 
             Dim bar = CType(Member(lst, "VScrollBar1"), CYSANEX.Controls.VScrollBar)
             Assert.True(bar.Visible)
+            Assert.Equal(New Rectangle(184, 0, 16, 80), bar.Bounds)
             bar.Increment()
             Assert.Equal(58, groups(1).Y)
 

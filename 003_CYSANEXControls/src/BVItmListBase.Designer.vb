@@ -32,8 +32,7 @@ Partial Class BVItmListBase
         '
         'VScrollBar1
         '
-        Me.VScrollBar1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.VScrollBar1.Dock = System.Windows.Forms.DockStyle.Right
         Me.VScrollBar1.LargeChange = 30
         Me.VScrollBar1.Location = New System.Drawing.Point(168, 0)
         Me.VScrollBar1.Name = "VScrollBar1"
