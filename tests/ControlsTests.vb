@@ -148,6 +148,10 @@ Public Class ControlsTests
             Raise(lst, "OnMouseClick", Click(5, 3))
             Assert.False(bar.Visible)
             Assert.Equal({1, 22}, groups.Select(Function(g) g.Y))
+            ' The collapsed group's rows take no clicks: only carrot, not pear hidden under it.
+            log.Clear()
+            Raise(lst, "OnMouseClick", Click(50, 45))
+            Assert.Equal({"focused carrot!"}, log)
             ' Headers in GroupColor; the left strip of a group ends with it.
             Using bmp As New Bitmap(200, 80), g = Graphics.FromImage(bmp)
                 Raise(lst, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 200, 80)))

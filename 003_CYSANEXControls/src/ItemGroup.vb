@@ -208,14 +208,16 @@ Public Class ItemGroup
     End Sub
 
     ''' <summary>
-    ''' Selected and ItemFocused events from items are passed on with the group itself as sender,
-    ''' after InnerObject takes the item's object.
+    ''' Selected and ItemFocused events from the items of an expanded group are passed on with the
+    ''' group itself as sender, after InnerObject takes the item's object.
     ''' </summary>
     Protected Sub On_SomeSelected(ByVal sender As Object, ByVal e As EventArgs)
+        If Not intExpanded Then Exit Sub
         intSelectedObj = CType(sender, ListItem).objPtr
         OnSomeSelected(Me, e)
     End Sub
     Protected Sub On_ItemFocused(ByVal sender As Object, ByVal e As EventArgs)
+        If Not intExpanded Then Exit Sub
         intSelectedObj = CType(sender, ListItem).objPtr
         RaiseItemFocused(Me, e)
     End Sub
