@@ -224,16 +224,19 @@ Public Class ControlsTests
             Assert.False(dlg.IntelliSense.Visible)
             dlg.Expresion = "y ."
             Assert.True(dlg.IntelliSense.Visible)
+            ' The list opens just under the text box.
+            Dim txt = CType(Member(dlg, "txtExpresion"), TextBox)
+            Assert.Equal(txt.PointToScreen(New Point(0, txt.Height + 1)), dlg.IntelliSense.FindForm().Location)
             Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 5))
             Assert.Equal("ysin(", dlg.Expresion)
             Assert.False(dlg.IntelliSense.Visible)
 
-            ' Typing after the trigger selects; a pick then is added after the typed text.
-            dlg.Expresion = "y ."
-            dlg.Expresion = "y .c"
+            ' Typing after the trigger selects; a pick then replaces the trigger and the typed text.
+            dlg.Expresion = "y+x ."
+            dlg.Expresion = "y+x .c"
             Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
             Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 25))
-            Assert.Equal("y .ccos(", dlg.Expresion)
+            Assert.Equal("y+xcos(", dlg.Expresion)
             Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
 
             dlg.Expresion = "y ."

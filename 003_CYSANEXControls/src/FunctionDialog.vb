@@ -23,8 +23,8 @@ Imports System.Windows.Forms
     Protected Sub Initialize()
         ISense = New InteliSense
         ISense.Parent = txtExpresion
-        ISense.Top = txtExpresion.Top + txtExpresion.Height + 1
-        ISense.Left = txtExpresion.Left + Len(txtExpresion.Text)
+        ISense.Top = txtExpresion.Height + 1
+        ISense.Left = Len(txtExpresion.Text)
         ' The offset is only stored here. Show applies it through UpdateLocation.
         TopMost = True
         ISense.Visible = False
@@ -77,12 +77,11 @@ Imports System.Windows.Forms
         If TypeOf (e.Obj) Is String Then
             ' Hidden first, so the TextChanged below does not search the list again.
             ISense.Hide()
-            Dim str As String = Microsoft.VisualBasic.Right(txtExpresion.Text, 2)
-            ' This uses the same trigger replacement as the editor: a trailing " ." is dropped
-            ' before the text is added.
-            If str = " ." Then
-                Dim I As Int32 = Len(txtExpresion.Text) - 2
-                txtExpresion.Text = Microsoft.VisualBasic.Left(txtExpresion.Text, I) & CStr(e.Obj)
+            Dim intPos As Short = InStr(txtExpresion.Text, " .", CompareMethod.Text)
+            ' The pick replaces the first " ." and the prefix typed after it, the text that
+            ' On_TextChange matched: "y .c" and "cos(" give "ycos(".
+            If intPos > 0 Then
+                txtExpresion.Text = Microsoft.VisualBasic.Left(txtExpresion.Text, intPos - 1) & CStr(e.Obj)
             Else
                 txtExpresion.Text &= CStr(e.Obj)
             End If
