@@ -254,17 +254,21 @@ Public Class ControlsTests
             ed.Add(New CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer With {.FunctionStringComparer = "Items", .OperatorType = CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer.EOperatorType.PropertyCollection}, "Items", Nothing)
             ed.Add("pi", "pi", Nothing)
             Dim txt = CType(Member(ed, "txtEditor"), TextBox)
+            ' Each list opens by the caret, below the lines, measured from the text box.
+            Dim at = Function() txt.PointToScreen(New Point(txt.SelectionStart, txt.Lines.Length * txt.Font.Height))
             txt.Text = "y ."
             Assert.True(ed.IntelliSense.Visible)
+            Assert.Equal(at(), ed.IntelliSense.FindForm().Location)
             Raise(ed.IntelliSense, "OnMouseDown", Click(30, 5))
             Assert.Equal("y .sin()", txt.Text)
             Assert.Equal(7, txt.SelectionStart)
             Assert.False(ed.IntelliSense.Visible)
             txt.Text &= " ."
             Raise(ed.IntelliSense, "OnMouseDown", Click(30, 45))
-            txt.Text &= " ."
+            txt.Text &= vbCrLf & " ."
+            Assert.Equal(at(), ed.IntelliSense.FindForm().Location)
             Raise(ed.IntelliSense, "OnMouseDown", Click(30, 25))
-            Assert.Equal("y .sin()pi .Items", txt.Text)
+            Assert.Equal("y .sin()pi" & vbCrLf & " .Items", txt.Text)
             Assert.False(ed.IntelliSense.Visible)
         End Using
     End Sub

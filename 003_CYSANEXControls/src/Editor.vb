@@ -23,8 +23,8 @@ Partial Public Class Editor
     Public Sub Initialize()
         InteliSense1 = New InteliSense
         InteliSense1.Parent = txtEditor
-        InteliSense1.Top = txtEditor.Top + txtEditor.Height + 1
-        InteliSense1.Left = txtEditor.Left + Len(txtEditor.Text)
+        InteliSense1.Top = txtEditor.Height + 1
+        InteliSense1.Left = Len(txtEditor.Text)
         InteliSense1.Visible = False
     End Sub
 
@@ -50,10 +50,9 @@ Partial Public Class Editor
             ' lines at a 13 px font height give 39.
             p.Y = ((txtEditor.Lines.GetUpperBound(0) + 1) * txtEditor.Font.Height)    'new line --> + line -->
             p.X = txtEditor.SelectionStart
-            Dim p2 As Point = PointToClient(txtEditor.Location)
+            InteliSense1.Top = p.Y
+            InteliSense1.Left = p.X
             InteliSense1.Show()
-            InteliSense1.Top = p2.Y + p.Y
-            InteliSense1.Left = p2.X + p.X
         End If
     End Sub
 
