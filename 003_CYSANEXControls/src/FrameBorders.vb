@@ -8,11 +8,43 @@ Namespace GraphicsObjects
         Implements IMidRange.IScreen
 
         Protected intRect As Rectangle
+        Protected intTopBorder As Integer
+        Protected intXLabelsWidth As Integer
+        Protected intRightBorder As Integer
+        Protected intYLabelsHeight As Integer
 
-        Public Property TopBorder As Integer
-        Public Property XLabelsWidth As Integer
-        Public Property RightBorder As Integer
-        Public Property YLabelsHeight As Integer
+        Public Property TopBorder() As Integer
+            Get
+                Return intTopBorder
+            End Get
+            Set(ByVal Value As Integer)
+                intTopBorder = Value
+            End Set
+        End Property
+        Public Property XLabelsWidth() As Integer
+            Get
+                Return intXLabelsWidth
+            End Get
+            Set(ByVal Value As Integer)
+                intXLabelsWidth = Value
+            End Set
+        End Property
+        Public Property RightBorder() As Integer
+            Get
+                Return intRightBorder
+            End Get
+            Set(ByVal Value As Integer)
+                intRightBorder = Value
+            End Set
+        End Property
+        Public Property YLabelsHeight() As Integer
+            Get
+                Return intYLabelsHeight
+            End Get
+            Set(ByVal Value As Integer)
+                intYLabelsHeight = Value
+            End Set
+        End Property
 
         Public Sub New(ByVal x As Integer, ByVal y As Integer, ByVal Width As Integer, ByVal Height As Integer)
             intRect = New Rectangle(x, y, Width, Height)

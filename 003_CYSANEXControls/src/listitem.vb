@@ -9,10 +9,18 @@ Partial Public Class ListItem
 
     Protected intName As String
     Protected intParentGroup As ItemGroup
+    Protected intObjPtr As Object
     ''' <summary>
     ''' The object given to CategorizedList.Add, handed on when the item is clicked.
     ''' </summary>
-    Public Property objPtr As Object
+    Public Property objPtr() As Object
+        Get
+            Return intObjPtr
+        End Get
+        Set(ByVal Value As Object)
+            intObjPtr = Value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Initialize is called from this constructor, so an override runs before the derived
