@@ -72,6 +72,9 @@ Public Class ControlsTests
             ' The items overflow the 160 px control: scrolling moves them up.
             Dim bar = CType(Member(iv, "VScrollBar1"), CYSANEX.Controls.VScrollBar)
             Assert.True(bar.Visible)
+            Assert.Equal(New Rectangle(284, 0, 16, 160), bar.Bounds)
+            iv.Width = 330
+            Assert.Equal(New Rectangle(314, 0, 16, 160), bar.Bounds)
             bar.Increment()
             Assert.True(iv.Items(0).Y < 5)
             bar.Decrement()
@@ -129,6 +132,7 @@ Public Class ControlsTests
 
             Dim bar = CType(Member(lst, "VScrollBar1"), CYSANEX.Controls.VScrollBar)
             Assert.True(bar.Visible)
+            Assert.Equal(New Rectangle(184, 0, 16, 80), bar.Bounds)
             bar.Increment()
             Assert.Equal(58, groups(1).Y)
 
@@ -144,6 +148,10 @@ Public Class ControlsTests
             Raise(lst, "OnMouseClick", Click(5, 3))
             Assert.False(bar.Visible)
             Assert.Equal({1, 22}, groups.Select(Function(g) g.Y))
+            ' The collapsed group's rows take no clicks: only carrot, not pear hidden under it.
+            log.Clear()
+            Raise(lst, "OnMouseClick", Click(50, 45))
+            Assert.Equal({"focused carrot!"}, log)
             ' Headers in GroupColor; the left strip of a group ends with it.
             Using bmp As New Bitmap(200, 80), g = Graphics.FromImage(bmp)
                 Raise(lst, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 200, 80)))
@@ -216,16 +224,19 @@ Public Class ControlsTests
             Assert.False(dlg.IntelliSense.Visible)
             dlg.Expresion = "y ."
             Assert.True(dlg.IntelliSense.Visible)
+            ' The list opens just under the text box.
+            Dim txt = CType(Member(dlg, "txtExpresion"), TextBox)
+            Assert.Equal(txt.PointToScreen(New Point(0, txt.Height + 1)), dlg.IntelliSense.FindForm().Location)
             Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 5))
             Assert.Equal("ysin(", dlg.Expresion)
             Assert.False(dlg.IntelliSense.Visible)
 
-            ' Typing after the trigger selects; a pick then is added after the typed text.
-            dlg.Expresion = "y ."
-            dlg.Expresion = "y .c"
+            ' Typing after the trigger selects; a pick then replaces the trigger and the typed text.
+            dlg.Expresion = "y+x ."
+            dlg.Expresion = "y+x .c"
             Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
             Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 25))
-            Assert.Equal("y .ccos(", dlg.Expresion)
+            Assert.Equal("y+xcos(", dlg.Expresion)
             Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
 
             dlg.Expresion = "y ."
@@ -243,17 +254,21 @@ Public Class ControlsTests
             ed.Add(New CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer With {.FunctionStringComparer = "Items", .OperatorType = CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer.EOperatorType.PropertyCollection}, "Items", Nothing)
             ed.Add("pi", "pi", Nothing)
             Dim txt = CType(Member(ed, "txtEditor"), TextBox)
+            ' Each list opens by the caret, below the lines, measured from the text box.
+            Dim at = Function() txt.PointToScreen(New Point(txt.SelectionStart, txt.Lines.Length * txt.Font.Height))
             txt.Text = "y ."
             Assert.True(ed.IntelliSense.Visible)
+            Assert.Equal(at(), ed.IntelliSense.FindForm().Location)
             Raise(ed.IntelliSense, "OnMouseDown", Click(30, 5))
             Assert.Equal("y .sin()", txt.Text)
             Assert.Equal(7, txt.SelectionStart)
             Assert.False(ed.IntelliSense.Visible)
             txt.Text &= " ."
             Raise(ed.IntelliSense, "OnMouseDown", Click(30, 45))
-            txt.Text &= " ."
+            txt.Text &= vbCrLf & " ."
+            Assert.Equal(at(), ed.IntelliSense.FindForm().Location)
             Raise(ed.IntelliSense, "OnMouseDown", Click(30, 25))
-            Assert.Equal("y .sin()pi .Items", txt.Text)
+            Assert.Equal("y .sin()pi" & vbCrLf & " .Items", txt.Text)
             Assert.False(ed.IntelliSense.Visible)
         End Using
     End Sub
