@@ -391,11 +391,13 @@ Imports CYSANEX.Core
     End Sub
 
     ''' <summary>
-    ''' The location is refreshed first. Focus then returns to the target so typing continues in
-    ''' the text box. VisibleChanged is raised explicitly.
+    ''' The location is refreshed first, and the target's form owns the pop-up, so the list stays
+    ''' above it. Focus then returns to the target so typing continues in the text box.
+    ''' VisibleChanged is raised explicitly.
     ''' </summary>
     Public Overloads Sub Show()
         UpdateLocation()
+        If Not Parent Is Nothing Then intPopUpFrm.Owner = Parent.FindForm()
         MyBase.Show()
         intPopUpFrm.Show()
         If Not Parent Is Nothing Then
