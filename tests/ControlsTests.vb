@@ -224,9 +224,10 @@ Public Class ControlsTests
             Assert.False(dlg.IntelliSense.Visible)
             dlg.Expresion = "y ."
             Assert.True(dlg.IntelliSense.Visible)
-            ' The list opens just under the text box.
+            ' The list opens just under the text box, owned by the dialog so that it stays above it.
             Dim txt = CType(Member(dlg, "txtExpresion"), TextBox)
             Assert.Equal(txt.PointToScreen(New Point(0, txt.Height + 1)), dlg.IntelliSense.FindForm().Location)
+            Assert.Same(dlg, dlg.IntelliSense.FindForm().Owner)
             Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 5))
             Assert.Equal("ysin(", dlg.Expresion)
             Assert.False(dlg.IntelliSense.Visible)
