@@ -195,7 +195,7 @@ Public Class ToolBarTests
     Public Sub K3_BandsAndButtonsPlacedAnyWayBelongToTheirToolbar()
         Using frm As New Form
             Dim tb = ShowBar(frm)
-            Dim push = tb.Bands("b1").Buttons("push")
+            Dim b1 = tb.Bands("b1"), push = b1.Buttons("push")
             tb.Bands("b1").Buttons.Remove(push)
             tb.Bands("b2").Buttons.Add(push)
             Assert.Equal(New Point(117, 2), push.Location)
@@ -210,6 +210,26 @@ Public Class ToolBarTests
             b5.Buttons.Add(New BVToolBarButton("x"))
             Snap(tb)
             Assert.Equal(New Integer() {1, 11, 50}, Array.ConvertAll({0, 1, 2}, Function(i) tb.Bands(i).Location.X))
+
+            ' The inserted band's growth moves the next ones; the added band's press reaches the bar.
+            Dim clicked As New List(Of String), changes As Integer
+            AddHandler tb.ButtonClick, Sub(s, e) clicked.Add(e.Button.Name)
+            b3.Buttons.Add(New BVToolBarButton("y"))
+            Assert.Equal(New Integer() {1, 40, 79}, Array.ConvertAll({0, 1, 2}, Function(i) tb.Bands(i).Location.X))
+            b4.Buttons.Add(New BVToolBarButton("z"))
+            Press(tb, 95, 14)
+            ' Bands taken off any way leave the toolbar, which lays out again.
+            tb.Bands.RemoveAt(2)
+            Press(tb, 95, 14)
+            Assert.Equal(New String() {"z"}, clicked.ToArray)
+            tb.Bands.Remove(b3)
+            Assert.Equal(1, b5.Location.X)
+            b5.Parent = Nothing
+            tb.Bands.Add(b3)
+            AddHandler tb.Bands.Change, Sub(s, e) changes += 1
+            tb.Bands.Clear()
+            Assert.True(changes > 0)
+            Assert.True(Array.TrueForAll({b1, b3, b4, b5}, Function(b) b.Parent Is Nothing))
         End Using
     End Sub
 

@@ -60,11 +60,18 @@ Imports CYSANEX.Core
         ' The band is tied to the toolbar that owns this collection.
         band.Parent = tlbar
         OnChange(Me, New EventArgs())
-        AddHandler band.Change, AddressOf OnChange
-        AddHandler band.VisibilityChange, AddressOf OnChange
-        AddHandler band.ButtonClick, AddressOf OnButtonClick
-        AddHandler band.ButtonDropDown, AddressOf OnButtonDropDown
     End Function
+
+    ''' <summary>
+    ''' Add and IList.Add place a band through here too, so each band placed is joined once.
+    ''' </summary>
+    Public Overrides Sub Insert(ByVal index As Integer, ByVal value As Object)
+        MyBase.Insert(index, value)
+        AddHandler CType(value, BVToolBarBand).Change, AddressOf OnChange
+        AddHandler CType(value, BVToolBarBand).VisibilityChange, AddressOf OnChange
+        AddHandler CType(value, BVToolBarBand).ButtonClick, AddressOf OnButtonClick
+        AddHandler CType(value, BVToolBarBand).ButtonDropDown, AddressOf OnButtonDropDown
+    End Sub
 
     Public Shadows Sub Remove(ByVal band As BVToolBarBand)
         MyBase.Remove(band)

@@ -243,7 +243,7 @@ Imports CYSANEX.Core
             ' this tooltip.
             If Not ctrl Is Nothing Then RemoveHandler ctrl.Disposed, AddressOf Ctrl_Dispose
             ctrl = Value
-            AddHandler ctrl.Disposed, AddressOf Ctrl_Dispose
+            If Not ctrl Is Nothing Then AddHandler ctrl.Disposed, AddressOf Ctrl_Dispose
         End Set
     End Property
 

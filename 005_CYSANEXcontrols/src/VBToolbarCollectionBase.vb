@@ -86,9 +86,12 @@ Imports System.Collections
             Return Alist.Item(index)
         End Get
         Set(ByVal Value As Object)
-            ' Change follows the store, so handlers see the new value.
+            ' Change follows the store, so handlers see the new value. The old item leaves the
+            ' toolbar.
+            Dim OldValue As Object = Alist.Item(index)
             CType(Value, BVToolBarObjectBase).Parent = tlbar
             Alist.Item(index) = Value
+            If OldValue IsNot Value Then CType(OldValue, BVToolBarObjectBase).Parent = Nothing
             RaiseEvent Change(Me, New System.EventArgs)
         End Set
     End Property
@@ -108,7 +111,10 @@ Imports System.Collections
         RaiseEvent Change(Me, New System.EventArgs)
     End Sub
     Public Overridable Sub Clear() Implements System.Collections.IList.Clear
-        Alist.Clear()
+        ' Each item leaves as Remove lets it go.
+        For Each value As Object In Alist.ToArray
+            Remove(value)
+        Next
     End Sub
     Public Overridable Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo
         Alist.CopyTo(array, index)
@@ -119,7 +125,7 @@ Imports System.Collections
     Public Overridable Function IndexOf(ByVal value As Object) As Integer Implements System.Collections.IList.IndexOf
         Return Alist.IndexOf(value)
     End Function
-    Public Sub Insert(ByVal index As Integer, ByVal value As Object) Implements System.Collections.IList.Insert
+    Public Overridable Sub Insert(ByVal index As Integer, ByVal value As Object) Implements System.Collections.IList.Insert
         ' The index may run from 0 to Count; Count appends at the end.
         CType(value, BVToolBarObjectBase).Parent = tlbar
         Alist.Insert(index, value)
@@ -134,21 +140,22 @@ Imports System.Collections
 #Region "defining protected methods.."
     Protected Overridable Function Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
         ' Returns the new item's index, which is the old count: adding to a list of 3 gives 3.
-        CType(value, BVToolBarObjectBase).Parent = tlbar
-        Add = Alist.Add(value)
-        RaiseEvent Change(Me, New System.EventArgs)
+        ' The item joins as Insert joins it.
+        Add = Alist.Count
+        Insert(Alist.Count, value)
     End Function
     Public Overridable Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
-        ' Removing a value that is not in the list changes nothing and raises no Change.
+        ' Removing a value that is not in the list changes nothing and raises no Change. The
+        ' value removed leaves the toolbar.
         If Alist.Contains(value) Then
             Alist.Remove(value)
+            CType(value, BVToolBarObjectBase).Parent = Nothing
             RaiseEvent Change(Me, New System.EventArgs)
         End If
     End Sub
     Public Overridable Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
         ' An index outside 0 to Count - 1 throws here, before Change is raised.
-        Alist.RemoveAt(index)
-        RaiseEvent Change(Me, New System.EventArgs)
+        Remove(Alist.Item(index))
     End Sub
 
     ''' <summary>
