@@ -236,7 +236,7 @@ Public Class ToolBarTests
     <Fact>
     Public Sub K4_ScrollBarsStepDragWheelAndReportScroll()
         Using frm As New Form
-            Dim hsb As New CYSANEX.Controls.HScrollBar, vsb As New CYSANEX.Controls.VScrollBar With {.Left = 200}
+            Dim hsb As New CYSANEX.Controls.HScrollBar, vsb As New CYSANEX.Controls.VScrollBar With {.Left = 200, .Minimum = 10, .Maximum = 60, .SmallChange = 7}
             frm.Controls.AddRange(New Control() {hsb, vsb})
             frm.Show()
             Application.DoEvents()
@@ -250,25 +250,36 @@ Public Class ToolBarTests
             Assert.Equal(ScrollOrientation.HorizontalScroll, last.ScrollOrientation)
             Fire(Member(hsb, "btnLeft"), "OnClick", EventArgs.Empty)
             Fire(hsb, "OnMouseDown", Mouse(hsb.Width - 25, 5))
-            Assert.Equal({50, 70}, {last.OldValue, last.NewValue})
+            Assert.Equal({50, 60}, {last.OldValue, last.NewValue})
             Fire(hsb, "OnMouseDown", Mouse(25, 5))
             Fire(hsb, "OnMouseWheel", Mouse(0, 0, MouseButtons.None, -120))
-            Assert.Equal(74, hsb.Value)
+            Assert.Equal(62, hsb.Value)
             Fire(hsb, "OnMouseWheel", Mouse(0, 0, MouseButtons.None, -1200))
-            Assert.Equal({74, 100, CInt(ScrollEventType.Last)}, {last.OldValue, last.NewValue, CInt(last.Type)})
+            Assert.Equal({62, 100, CInt(ScrollEventType.Last)}, {last.OldValue, last.NewValue, CInt(last.Type)})
             Dim thumb = CType(Member(hsb, "btnMiddle"), Control)
             Fire(thumb, "OnMouseDown", Mouse(5, 5))
             Fire(thumb, "OnMouseMove", Mouse(5 - hsb.Width, 5))
             Assert.Equal({100, 0}, {last.OldValue, last.NewValue})
             Assert.Equal(CType(Member(hsb, "btnLeft"), Control).Right, thumb.Left)
+            Fire(thumb, "OnMouseMove", Mouse(5 + hsb.Width, 5))
+            Assert.Equal({0, 100, CInt(ScrollEventType.Last)}, {last.OldValue, last.NewValue, CInt(last.Type)})
+            ' Value set in code moves the thumb, from Minimum on, and raises no Scroll.
+            hsb.Minimum = 10
             hsb.Value = -5
-            Assert.Equal(0, hsb.Value)
+            Assert.Equal({10, 100}, {CInt(hsb.Value), last.NewValue})
+            Assert.Equal(CType(Member(hsb, "btnLeft"), Control).Right, thumb.Left)
 
+            ' Steps and limits set before the bar is shown hold; the thumb maps Minimum..Maximum.
+            Dim vthumb = CType(Member(vsb, "btnMiddle"), Control)
             vsb.Value = 10
+            Assert.Equal(CType(Member(vsb, "btnUp"), Control).Bottom, vthumb.Top)
             Fire(Member(vsb, "btnDown"), "OnClick", EventArgs.Empty)
             Fire(vsb, "OnMouseDown", Mouse(5, vsb.Height - 25))
-            Assert.Equal({15, 35}, {last.OldValue, last.NewValue})
+            Assert.Equal({17, 27}, {last.OldValue, last.NewValue})
             Assert.Equal(ScrollOrientation.VerticalScroll, last.ScrollOrientation)
+            Fire(vthumb, "OnMouseDown", Mouse(5, 5))
+            Fire(vthumb, "OnMouseMove", Mouse(5, 5 - vsb.Height))
+            Assert.Equal({27, 10, CInt(ScrollEventType.First)}, {last.OldValue, last.NewValue, CInt(last.Type)})
         End Using
     End Sub
 

@@ -80,12 +80,13 @@ Partial Public Class HScrollBar
 
             btnMiddle.Location = New System.Drawing.Point(intPos, 0)
 
-            ' Pixel position maps linearly onto 0..Maximum. With the default 152 wide bar and 22
-            ' wide arrows, a thumb at 76 gives 100 * 54 / 108 = 50.
-            intValue = intMax * (intPos - btnLeft.Width) / (Width - btnLeft.Width - btnRight.Width)
-            If (intPos = intMin) Then
+            ' Pixel position maps linearly onto Minimum..Maximum, the inverse of
+            ' SetMidButtonLocation. With the default 152 wide bar and 22 wide arrows and thumb, a
+            ' thumb at 65 gives 0 + 100 * 43 / 86 = 50.
+            intValue = intMin + (intMax - intMin) * (intPos - btnLeft.Width) / (ScrollAreaRange - btnMiddle.Width)
+            If (intValue = intMin) Then
                 MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
-            ElseIf (intPos = intMax) Then
+            ElseIf (intValue = intMax) Then
                 MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
             ElseIf (intValue > intOldValue) Then
                 MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, intOldValue, CInt(intValue), intOrientation))
@@ -113,12 +114,12 @@ Partial Public Class HScrollBar
     End Property
 
     ''' <summary>
-    ''' Thumb left is the arrow width plus the value's share of the room left after the thumb. Value
-    ''' 50 gives 22 + 50 * (108 - 22) / 100 = 65. A Maximum of zero makes the division non-finite
-    ''' and CInt throws.
+    ''' Thumb left is the arrow width plus the value's share of Minimum..Maximum of the room left
+    ''' after the thumb. Value 50 gives 22 + (50 - 0) * (108 - 22) / (100 - 0) = 65. A Maximum equal
+    ''' to Minimum makes the division non-finite and CInt throws.
     ''' </summary>
     Protected Overrides Sub SetMidButtonLocation()
-        btnMiddle.Location = New System.Drawing.Point(CInt(btnLeft.Width + intValue * (ScrollAreaRange - btnMiddle.Width) / intMax), 0)
+        btnMiddle.Location = New System.Drawing.Point(CInt(btnLeft.Width + (intValue - intMin) * (ScrollAreaRange - btnMiddle.Width) / (intMax - intMin)), 0)
     End Sub
 
 End Class
@@ -193,12 +194,12 @@ Partial Public Class VScrollBar
 
             btnMiddle.Location = New System.Drawing.Point(0, intPos)
 
-            ' With the default 150 tall bar and 22 high arrows, a thumb at 75 gives 100 * 53 / 106
-            ' = 50.
-            intValue = intMax * (intPos - btnUp.Height) / (Height - btnUp.Height - btnDown.Height)
-            If (intPos = intMin) Then
+            ' With the default 150 tall bar and 22 high arrows and thumb, a thumb at 64 gives
+            ' 0 + 100 * 42 / 84 = 50.
+            intValue = intMin + (intMax - intMin) * (intPos - btnUp.Height) / (ScrollAreaRange - btnMiddle.Height)
+            If (intValue = intMin) Then
                 MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.First, intOldValue, CInt(intValue), intOrientation))
-            ElseIf (intPos = intMax) Then
+            ElseIf (intValue = intMax) Then
                 MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.Last, intOldValue, CInt(intValue), intOrientation))
             ElseIf (intValue > intOldValue) Then
                 MyBase.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, intOldValue, CInt(intValue), intOrientation))
@@ -222,10 +223,11 @@ Partial Public Class VScrollBar
     End Property
 
     ''' <summary>
-    ''' Same mapping as the horizontal thumb, on Y. A Maximum of zero makes CInt throw here too.
+    ''' Same mapping as the horizontal thumb, on Y. A Maximum equal to Minimum makes CInt throw
+    ''' here too.
     ''' </summary>
     Protected Overrides Sub SetMidButtonLocation()
-        btnMiddle.Location = New System.Drawing.Point(0, CInt(btnUp.Height + intValue * (ScrollAreaRange - btnMiddle.Height) / intMax))
+        btnMiddle.Location = New System.Drawing.Point(0, CInt(btnUp.Height + (intValue - intMin) * (ScrollAreaRange - btnMiddle.Height) / (intMax - intMin)))
     End Sub
 
 End Class

@@ -15,10 +15,10 @@ Partial Public Class [ScrollBar]
     ''' Limits are whole numbers, but the value and both step sizes are Single. Steps and drags can
     ''' therefore leave fractional values, which Scroll events report through CInt.
     ''' </summary>
-    Protected intMax As Integer
+    Protected intMax As Integer = 100
     Protected intMin As Integer
-    Protected intStep As Single
-    Protected intSmallStep As Single
+    Protected intStep As Single = 20
+    Protected intSmallStep As Single = 5
     Protected intValue As Single
     Protected intOrientation As ScrollOrientation = ScrollOrientation.VerticalScroll
 
@@ -31,15 +31,10 @@ Partial Public Class [ScrollBar]
     End Sub
 
     ''' <summary>
-    ''' Load runs after the constructor, so these defaults replace any step or limit set earlier,
-    ''' including those set by InitializeComponent of a derived control.
+    ''' The defaults 20/5/100/0 are the fields' initial values, so the steps and limits set by
+    ''' InitializeComponent of a derived control or by the caller are kept.
     ''' </summary>
     Protected Sub on_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        intStep = 20
-        intSmallStep = 5
-        intMax = 100
-        intMin = 0
-
         SetMidButtonLocation()
     End Sub
 #End Region
@@ -87,7 +82,7 @@ Partial Public Class [ScrollBar]
         End Get
         Set(ByVal Value As Single)
             ' Input outside the limits is clamped to Minimum or Maximum rather than rejected. This
-            ' setter neither moves the thumb nor raises Scroll.
+            ' setter moves the thumb but raises no Scroll.
             If (Value >= intMin) And (Value <= intMax) Then
                 intValue = Value
             ElseIf (Value < intMin) Then
@@ -95,6 +90,7 @@ Partial Public Class [ScrollBar]
             Else
                 intValue = (intMax)
             End If
+            SetMidButtonLocation()
         End Set
     End Property
 
