@@ -300,8 +300,12 @@ Public Class ToolBarTests
             Assert.Equal(SystemColors.Info, pop.BackColor)
             Snap(tip)
             Assert.Equal(Color.Red.ToArgb, Snap(tip).GetPixel(20, 20).ToArgb)
-            Assert.True(tip.Height < 128)
+            Assert.Equal(54, tip.Height)
             Assert.Equal(tip.Size, pop.ClientSize)
+            ' A shown tip paints its new text at once.
+            Application.DoEvents()
+            tip.Text = "Hello there, here is a longer text that takes more lines"
+            Assert.True(tip.Height > 54)
             Fire(Member(tip, "BtnClose"), "OnClick", EventArgs.Empty)
             Assert.False(pop.Visible)
 

@@ -226,6 +226,7 @@ Imports CYSANEX.Core
             If TxtWrapp Is Nothing Then
             Else
                 TxtWrapp.Text = Value
+                Me.Refresh()
             End If
         End Set
     End Property
@@ -307,7 +308,7 @@ Imports CYSANEX.Core
             ' Resizing here raises OnResize, which resizes the form and the wrap width to
             ' match.
             If intAutoReSize Then
-                Me.Height = TxtWrapp.WrappedTextHeight + y
+                Me.Height = TxtWrapp.WrappedTextHeight
                 Me.Width = TxtWrapp.WrappWidth
             End If
 
