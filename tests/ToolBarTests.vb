@@ -195,7 +195,7 @@ Public Class ToolBarTests
     Public Sub K3_BandsAndButtonsPlacedAnyWayBelongToTheirToolbar()
         Using frm As New Form
             Dim tb = ShowBar(frm)
-            Dim push = tb.Bands("b1").Buttons("push")
+            Dim b1 = tb.Bands("b1"), push = b1.Buttons("push")
             tb.Bands("b1").Buttons.Remove(push)
             tb.Bands("b2").Buttons.Add(push)
             Assert.Equal(New Point(117, 2), push.Location)
@@ -210,13 +210,33 @@ Public Class ToolBarTests
             b5.Buttons.Add(New BVToolBarButton("x"))
             Snap(tb)
             Assert.Equal(New Integer() {1, 11, 50}, Array.ConvertAll({0, 1, 2}, Function(i) tb.Bands(i).Location.X))
+
+            ' The inserted band's growth moves the next ones; the added band's press reaches the bar.
+            Dim clicked As New List(Of String), changes As Integer
+            AddHandler tb.ButtonClick, Sub(s, e) clicked.Add(e.Button.Name)
+            b3.Buttons.Add(New BVToolBarButton("y"))
+            Assert.Equal(New Integer() {1, 40, 79}, Array.ConvertAll({0, 1, 2}, Function(i) tb.Bands(i).Location.X))
+            b4.Buttons.Add(New BVToolBarButton("z"))
+            Press(tb, 95, 14)
+            ' Bands taken off any way leave the toolbar, which lays out again.
+            tb.Bands.RemoveAt(2)
+            Press(tb, 95, 14)
+            Assert.Equal(New String() {"z"}, clicked.ToArray)
+            tb.Bands.Remove(b3)
+            Assert.Equal(1, b5.Location.X)
+            b5.Parent = Nothing
+            tb.Bands.Add(b3)
+            AddHandler tb.Bands.Change, Sub(s, e) changes += 1
+            tb.Bands.Clear()
+            Assert.True(changes > 0)
+            Assert.True(Array.TrueForAll({b1, b3, b4, b5}, Function(b) b.Parent Is Nothing))
         End Using
     End Sub
 
     <Fact>
     Public Sub K4_ScrollBarsStepDragWheelAndReportScroll()
         Using frm As New Form
-            Dim hsb As New CYSANEX.Controls.HScrollBar, vsb As New CYSANEX.Controls.VScrollBar With {.Left = 200}
+            Dim hsb As New CYSANEX.Controls.HScrollBar, vsb As New CYSANEX.Controls.VScrollBar With {.Left = 200, .Minimum = 10, .Maximum = 60, .SmallChange = 7}
             frm.Controls.AddRange(New Control() {hsb, vsb})
             frm.Show()
             Application.DoEvents()
@@ -230,25 +250,36 @@ Public Class ToolBarTests
             Assert.Equal(ScrollOrientation.HorizontalScroll, last.ScrollOrientation)
             Fire(Member(hsb, "btnLeft"), "OnClick", EventArgs.Empty)
             Fire(hsb, "OnMouseDown", Mouse(hsb.Width - 25, 5))
-            Assert.Equal({50, 70}, {last.OldValue, last.NewValue})
+            Assert.Equal({50, 60}, {last.OldValue, last.NewValue})
             Fire(hsb, "OnMouseDown", Mouse(25, 5))
             Fire(hsb, "OnMouseWheel", Mouse(0, 0, MouseButtons.None, -120))
-            Assert.Equal(74, hsb.Value)
+            Assert.Equal(62, hsb.Value)
             Fire(hsb, "OnMouseWheel", Mouse(0, 0, MouseButtons.None, -1200))
-            Assert.Equal({74, 100, CInt(ScrollEventType.Last)}, {last.OldValue, last.NewValue, CInt(last.Type)})
+            Assert.Equal({62, 100, CInt(ScrollEventType.Last)}, {last.OldValue, last.NewValue, CInt(last.Type)})
             Dim thumb = CType(Member(hsb, "btnMiddle"), Control)
             Fire(thumb, "OnMouseDown", Mouse(5, 5))
             Fire(thumb, "OnMouseMove", Mouse(5 - hsb.Width, 5))
             Assert.Equal({100, 0}, {last.OldValue, last.NewValue})
             Assert.Equal(CType(Member(hsb, "btnLeft"), Control).Right, thumb.Left)
+            Fire(thumb, "OnMouseMove", Mouse(5 + hsb.Width, 5))
+            Assert.Equal({0, 100, CInt(ScrollEventType.Last)}, {last.OldValue, last.NewValue, CInt(last.Type)})
+            ' Value set in code moves the thumb, from Minimum on, and raises no Scroll.
+            hsb.Minimum = 10
             hsb.Value = -5
-            Assert.Equal(0, hsb.Value)
+            Assert.Equal({10, 100}, {CInt(hsb.Value), last.NewValue})
+            Assert.Equal(CType(Member(hsb, "btnLeft"), Control).Right, thumb.Left)
 
+            ' Steps and limits set before the bar is shown hold; the thumb maps Minimum..Maximum.
+            Dim vthumb = CType(Member(vsb, "btnMiddle"), Control)
             vsb.Value = 10
+            Assert.Equal(CType(Member(vsb, "btnUp"), Control).Bottom, vthumb.Top)
             Fire(Member(vsb, "btnDown"), "OnClick", EventArgs.Empty)
             Fire(vsb, "OnMouseDown", Mouse(5, vsb.Height - 25))
-            Assert.Equal({15, 35}, {last.OldValue, last.NewValue})
+            Assert.Equal({17, 27}, {last.OldValue, last.NewValue})
             Assert.Equal(ScrollOrientation.VerticalScroll, last.ScrollOrientation)
+            Fire(vthumb, "OnMouseDown", Mouse(5, 5))
+            Fire(vthumb, "OnMouseMove", Mouse(5, 5 - vsb.Height))
+            Assert.Equal({27, 10, CInt(ScrollEventType.First)}, {last.OldValue, last.NewValue, CInt(last.Type)})
         End Using
     End Sub
 
@@ -269,8 +300,12 @@ Public Class ToolBarTests
             Assert.Equal(SystemColors.Info, pop.BackColor)
             Snap(tip)
             Assert.Equal(Color.Red.ToArgb, Snap(tip).GetPixel(20, 20).ToArgb)
-            Assert.True(tip.Height < 128)
+            Assert.Equal(54, tip.Height)
             Assert.Equal(tip.Size, pop.ClientSize)
+            ' A shown tip paints its new text at once.
+            Application.DoEvents()
+            tip.Text = "Hello there, here is a longer text that takes more lines"
+            Assert.True(tip.Height > 54)
             Fire(Member(tip, "BtnClose"), "OnClick", EventArgs.Empty)
             Assert.False(pop.Visible)
 
