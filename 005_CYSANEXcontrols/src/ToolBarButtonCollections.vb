@@ -57,8 +57,6 @@ Imports CYSANEX.Core
 
     Public Shadows Function Add(ByVal band As BVToolBarBand) As Integer
         MyBase.Add(band)
-        ' The band is tied to the toolbar that owns this collection.
-        band.Parent = tlbar
         OnChange(Me, New EventArgs())
     End Function
 
@@ -146,7 +144,6 @@ End Class
 
     Public Overloads Function Add(ByVal Btn As BVToolBarButton) As Integer
         MyBase.Add(Btn)
-        Btn.Parent = tlbar
         AddHandler Btn.VisibilityChange, AddressOf OnChange
     End Function
 
