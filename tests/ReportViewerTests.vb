@@ -94,10 +94,10 @@ Public Class ReportViewerTests
     End Sub
 
     <Fact>
-    Public Sub R4_LoadFileWithTableUsesItsTableName()
+    Public Sub R4_LoadFileWithTableNamesItsDataSourceDataName()
         Using f As New ReportViewer.FormMiniBrowser
             f.Show()
-            f.LoadFile(WriteReport("data.rdlc"), Table("Customers", 2), "Other")
+            f.LoadFile(WriteReport("data.rdlc"), Table("Table1", 2), "Customers")
             Assert.Equal("Report data.rdlc" & vbLf & "  Data source Customers: 2 rows" & vbLf, Shown(f))
         End Using
     End Sub
@@ -107,7 +107,7 @@ Public Class ReportViewerTests
         Using f As New ReportViewer.FormMiniBrowser
             f.Show()
             Dim expected As String = "Report subs.rdlc" & vbLf & "  Subreport A" & vbLf & "    Data source Orders: 3 rows" & vbLf & "  Subreport B" & vbLf & "    Data source Orders: 3 rows" & vbLf
-            f.LoadFile(WriteReport("subs.rdlc", "A", "B"), Table("Orders", 3), "Orders", True)
+            f.LoadFile(WriteReport("subs.rdlc", "A", "B"), Table("Table1", 3), "Orders", True)
             Assert.Equal(expected, Shown(f))
             f.LoadFile(WriteReport("subs.rdlc", "A", "B"), Table("Orders", 3), "Orders", True)
             Assert.Equal(expected, Shown(f))

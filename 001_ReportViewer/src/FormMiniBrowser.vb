@@ -41,11 +41,11 @@ Public Class FormMiniBrowser
             If Not DataToMerge Is Nothing Then
                 If DataToSubReport Then
                     intData = DataToMerge
+                    intDataName = DataName
                     AddHandler .SubreportProcessing, New SubreportProcessingEventHandler(AddressOf OnSubReportLoading)
                 Else
-                    ' The table's TableName, not DataName, is the data source name, so it must
-                    ' match the dataset name in the report definition.
-                    .DataSources.Add(New ReportDataSource(DataToMerge.TableName, DataToMerge))
+                    ' DataName, the dataset name in the report definition, is the data source name.
+                    .DataSources.Add(New ReportDataSource(DataName, DataToMerge))
                 End If
             End If
             ' Set even when DataToMerge is Nothing, so it can be True with no handler attached.
@@ -80,11 +80,12 @@ Public Class FormMiniBrowser
 
 
     Private intData As DataTable
+    Private intDataName As String
     Private bHasSubReport As Boolean
     Private Sub OnSubReportLoading(ByVal sender As Object, ByVal e As SubreportProcessingEventArgs)
 
-        ' Every subreport gets this same table under its TableName.
-        e.DataSources.Add(New ReportDataSource(intData.TableName, intData))
+        ' Every subreport gets this same table under the DataName it was loaded with.
+        e.DataSources.Add(New ReportDataSource(intDataName, intData))
 
     End Sub
 #End Region
