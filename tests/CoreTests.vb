@@ -153,11 +153,15 @@ Public Class CoreTests
         Assert.Equal(6, changes)
         Assert.Equal(1, c.IndexOf("C"))
         Assert.True(c.Contains("X"))
-        Dim seen As New List(Of Object)
+        Dim seen As New List(Of Object), pairs As Integer
         For Each o As Object In c
             seen.Add(o)
+            For Each p As Object In c
+                pairs += 1
+            Next
         Next
         Assert.Equal(New Object() {"X", "C"}, seen)
+        Assert.Equal(4, pairs)
         Dim arr(2) As Object
         c.CopyTo(arr, 1)
         Assert.Equal(New Object() {Nothing, "X", "C"}, arr)

@@ -107,10 +107,9 @@ Public MustInherit Class BVCollectionBase
     ''' </summary>
     ''' <returns>An object that implements System.Collections.IEnumerator.</returns>
     Public Overridable Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        ' Every call rewinds and returns the same Tenum instance rather than a new enumerator,
-        ' so all callers share one position.
-        Tenum.Reset()
-        Return Tenum
+        ' Every call returns a new enumerator, so nested loops over the collection each keep
+        ' their own position.
+        Return New ArrayListEnumerator(Alist)
     End Function
 
     ''' <summary>
