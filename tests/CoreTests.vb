@@ -90,6 +90,10 @@ Public Class CoreTests
         Assert.Same(c, NameSpaceManager.Item(ns))
         Assert.Contains(ns, New ArrayList(NameSpaceManager.NameSpaces).ToArray)
         Assert.Equal(ns, c.Name)
+        c.Name = ns & "r"
+        Assert.Same(c, NameSpaceManager.Item(ns & "r"))
+        Assert.False(NameSpaceManager.Contains(ns))
+        c.Name = ns
 
         Dim m As New DescribibleBase With {.Name = "m"}
         Assert.True(c.Add(m))

@@ -195,7 +195,7 @@ End Class
 ''' </remarks>
 Public Class NameSpaceManager
 
-    Protected Shared Htbl As Dictionary(Of String, NSMemberContainer)
+    Protected Friend Shared Htbl As Dictionary(Of String, NSMemberContainer)
 
     Shared Sub New()
         If Htbl Is Nothing Then Htbl = New Dictionary(Of String, NSMemberContainer)
@@ -339,6 +339,11 @@ Public Class NSMemberContainer
                 If intNameSpace <> Value Then
 
                     If Not NameSpaceManager.Contains(Value) Then
+                        ' The manager then finds the container by its new name.
+                        If intNameSpace IsNot Nothing AndAlso NameSpaceManager.Item(intNameSpace) Is Me Then
+                            NameSpaceManager.Htbl.Remove(intNameSpace)
+                            NameSpaceManager.Htbl.Add(Value, Me)
+                        End If
                         intNameSpace = Value
                     Else
                         MessageManager.Send(Me, _
