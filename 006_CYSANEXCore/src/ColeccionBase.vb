@@ -152,9 +152,10 @@ Public Class MessageManager
     End Function
     Protected Shared Function CheckDebug(ByVal S As MessageEventArgs) As Boolean
         If intDebug = DebugMode.All Then Return True
-        If S.MessageType = MessageEventArgs.EMessageType.Warning AndAlso intDebug >= DebugMode.Warnings Then Return True
-        If S.MessageType = MessageEventArgs.EMessageType.Error AndAlso intDebug >= DebugMode.Errors Then Return True
-        If S.MessageType = MessageEventArgs.EMessageType.Excepcion AndAlso intDebug >= DebugMode.Exception Then Return True
+        ' Each mode lets its own kind and the graver kinds through.
+        If S.MessageType = MessageEventArgs.EMessageType.Warning AndAlso intDebug = DebugMode.Warnings Then Return True
+        If S.MessageType = MessageEventArgs.EMessageType.Error AndAlso intDebug >= DebugMode.Warnings AndAlso intDebug <= DebugMode.Errors Then Return True
+        If S.MessageType = MessageEventArgs.EMessageType.Excepcion AndAlso intDebug >= DebugMode.Warnings Then Return True
     End Function
     Public Shared Function Send(ByVal senderName As String, _
                                 ByVal S As MessageEventArgs) As Boolean
