@@ -152,9 +152,10 @@ Public Class MessageManager
     End Function
     Protected Shared Function CheckDebug(ByVal S As MessageEventArgs) As Boolean
         If intDebug = DebugMode.All Then Return True
-        If S.MessageType = MessageEventArgs.EMessageType.Warning AndAlso intDebug >= DebugMode.Warnings Then Return True
-        If S.MessageType = MessageEventArgs.EMessageType.Error AndAlso intDebug >= DebugMode.Errors Then Return True
-        If S.MessageType = MessageEventArgs.EMessageType.Excepcion AndAlso intDebug >= DebugMode.Exception Then Return True
+        ' Each mode lets its own kind and the graver kinds through.
+        If S.MessageType = MessageEventArgs.EMessageType.Warning AndAlso intDebug = DebugMode.Warnings Then Return True
+        If S.MessageType = MessageEventArgs.EMessageType.Error AndAlso intDebug >= DebugMode.Warnings AndAlso intDebug <= DebugMode.Errors Then Return True
+        If S.MessageType = MessageEventArgs.EMessageType.Excepcion AndAlso intDebug >= DebugMode.Warnings Then Return True
     End Function
     Public Shared Function Send(ByVal senderName As String, _
                                 ByVal S As MessageEventArgs) As Boolean
@@ -195,7 +196,7 @@ End Class
 ''' </remarks>
 Public Class NameSpaceManager
 
-    Protected Shared Htbl As Dictionary(Of String, NSMemberContainer)
+    Protected Friend Shared Htbl As Dictionary(Of String, NSMemberContainer)
 
     Shared Sub New()
         If Htbl Is Nothing Then Htbl = New Dictionary(Of String, NSMemberContainer)
@@ -339,6 +340,11 @@ Public Class NSMemberContainer
                 If intNameSpace <> Value Then
 
                     If Not NameSpaceManager.Contains(Value) Then
+                        ' The manager then finds the container by its new name.
+                        If intNameSpace IsNot Nothing AndAlso NameSpaceManager.Item(intNameSpace) Is Me Then
+                            NameSpaceManager.Htbl.Remove(intNameSpace)
+                            NameSpaceManager.Htbl.Add(Value, Me)
+                        End If
                         intNameSpace = Value
                     Else
                         MessageManager.Send(Me, _
