@@ -100,10 +100,9 @@ Imports System.Collections
 
 #Region "other methods.."
     Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        ' Every call hands back the one enumerator made in the constructor, rewound first, so
-        ' loops running at the same time share one position.
-        TEnum.Reset()
-        Return TEnum
+        ' Every call hands back a new enumerator on Alist, so loops running at the same time,
+        ' one inside the other, each keep their own position.
+        Return New ArrayListEnumerator(Alist)
     End Function
     Public Overridable Sub AddRange(ByVal Values() As Object)
         Alist.AddRange(Values)
