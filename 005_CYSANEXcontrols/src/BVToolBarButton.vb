@@ -199,7 +199,7 @@ Partial Public Class BVToolBarButton
     ''' </summary>
     Public Overrides Sub Redraw(ByVal sender As Object, ByVal P As PaintEventArgs)
         If intEnabled Then
-            ControlPaint.DrawButton(P.Graphics, intRec, ButtonState.All)
+            ControlPaint.DrawButton(P.Graphics, intRec, ButtonState.Normal)
         Else
             ControlPaint.DrawButton(P.Graphics, intRec, ButtonState.Inactive)
         End If
