@@ -142,6 +142,15 @@ Public Class ToolBarTests
             Fire(tb, "OnMouseMove", Mouse(300, 14, MouseButtons.None))
             Assert.False(pop.Visible)
             Assert.True(Same(plain, Snap(tb)))
+            ' A button drawn on its own is a raised frame.
+            Dim own As New Bitmap(40, 30), raised As New Bitmap(40, 30)
+            Using g = Graphics.FromImage(own)
+                b1.Buttons("push").Redraw(tb, New PaintEventArgs(g, tb.ClientRectangle))
+            End Using
+            Using g = Graphics.FromImage(raised)
+                ControlPaint.DrawButton(g, b1.Buttons("push").Rectangle, ButtonState.Normal)
+            End Using
+            Assert.True(Same(raised, own))
 
             Dim clicked As New List(Of String)
             AddHandler tb.ButtonClick, Sub(s, e) clicked.Add(e.Button.Name)
@@ -210,6 +219,14 @@ Public Class ToolBarTests
             b5.Buttons.Add(New BVToolBarButton("x"))
             Snap(tb)
             Assert.Equal(New Integer() {1, 11, 50}, Array.ConvertAll({0, 1, 2}, Function(i) tb.Bands(i).Location.X))
+            ' A loop inside a loop over the same bands sees every pair.
+            Dim pairs As Integer
+            For Each one As BVToolBarBand In tb.Bands
+                For Each two As BVToolBarBand In tb.Bands
+                    pairs += 1
+                Next
+            Next
+            Assert.Equal(9, pairs)
 
             ' The inserted band's growth moves the next ones; the added band's press reaches the bar.
             Dim clicked As New List(Of String), changes As Integer
