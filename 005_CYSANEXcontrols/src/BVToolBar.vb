@@ -218,6 +218,7 @@ Partial Public Class BVToolBar
                 Width = intButtonSize.Width + 4
             End If
         End If
+        MyBase.OnResize(e)
         ReEnter2 = False
     End Sub
 
