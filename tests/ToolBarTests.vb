@@ -207,6 +207,7 @@ Public Class ToolBarTests
             Dim b1 = tb.Bands("b1"), push = b1.Buttons("push")
             tb.Bands("b1").Buttons.Remove(push)
             tb.Bands("b2").Buttons.Add(push)
+            push.Parent = tb
             Assert.Equal(New Point(117, 2), push.Location)
 
             Dim bar2 As New BVToolBar
