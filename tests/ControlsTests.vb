@@ -244,6 +244,10 @@ Public Class ControlsTests
             Assert.True(dlg.IntelliSense.Visible)
             Raise(dlg, "OnClick", EventArgs.Empty)
             Assert.False(dlg.IntelliSense.Visible)
+            ' Clearing the text, trigger and all, closes the open list.
+            dlg.Expresion = "x ."
+            dlg.Expresion = ""
+            Assert.False(dlg.IntelliSense.Visible)
         End Using
     End Sub
 

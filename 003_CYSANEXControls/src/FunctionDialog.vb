@@ -46,6 +46,11 @@ Imports System.Windows.Forms
         ' an entry.
         If ISense.Visible = True Then
             Dim intPos As Short = InStr(txtExpresion.Text, " .", CompareMethod.Text)    ' search first re-occurance
+            ' With the trigger gone, its " ." deleted or the text cleared, the list closes.
+            If intPos = 0 Then
+                ISense.Hide()
+                Exit Sub
+            End If
             ' intPos is the 1-based position of the space. For example, "ab .su" has length 6
             ' and intPos 3, so Right takes 6-3-1 = 2 characters, "su".
             Dim str As String = Microsoft.VisualBasic.Right(txtExpresion.Text, Len(txtExpresion.Text) - intPos - 1) ' search any text after the . if any
@@ -88,7 +93,8 @@ Imports System.Windows.Forms
             Dim j As Int32 = Len(txtExpresion.Text)
             txtExpresion.SelectionStart = j
         Else
-            System.Diagnostics.Debugger.Break()
+            ' Only text entries are written; other objects stop a debugger, never a running program.
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         End If
     End Sub
 #End Region
