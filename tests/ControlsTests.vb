@@ -23,10 +23,10 @@ Public Class ControlsTests
         Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
     End Function
 
-    ''' <summary>How many times the list is subscribed to the shared Seleccionable.Selected.</summary>
+    ''' <summary>How many times the list or item is subscribed to the shared Seleccionable.Selected.</summary>
     Private Shared Function SelectedSubscriptions(ByVal lst As Object) As Integer
         Dim d = CType(GetType(Seleccionable).GetField("SelectedEvent", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing), [Delegate])
-        Return d.GetInvocationList().Count(Function(h) h.Target Is lst)
+        Return If(d Is Nothing, 0, d.GetInvocationList().Count(Function(h) h.Target Is lst))
     End Function
 
     Private Shared Function Shown(ByVal ctl As Control) As Form
@@ -54,6 +54,7 @@ Public Class ControlsTests
     <Fact>
     Public Sub ImageViewerStacksThumbnailsAndReportsTheItemUnderThePointer()
         Dim iv As New ImageViewer With {.Size = New Size(300, 160), .AllowDeletions = ImageViewer.EAllowDeletions.All}
+        Dim beta As ImageItem
         Using frm = Shown(iv)
             Dim log As New List(Of String)
             AddHandler iv.ItemAdded, Sub(s, e) log.Add("added " & CType(e.Item, ImageItem).Description & " " & e.Obj.ToString)
@@ -97,15 +98,22 @@ Public Class ControlsTests
             Raise(iv, "OnKeyDown", New KeyEventArgs(Keys.Delete))
             Assert.Equal({"removed alpha a"}, log)
             iv.SelectItem(pic)
+            beta = iv.Item("b")
             iv.Remove("b")
-            Assert.Null(iv.GetSelectedObject)
+            ' The selection stays on its item; the removed item is left unhooked.
+            Assert.Same(pic, iv.GetSelectedObject)
+            Assert.Null(Member(beta, "ItemFocusedEvent"))
             iv.Clear()
             Assert.Equal({"removed alpha a", "removed beta b", "cleared"}, log)
             Assert.Equal(0, iv.Count)
             Assert.Null(iv.GetSelectedObject)
             iv.Add("x", img) : iv.Add("y", img)
             Assert.Null(iv.GetSelectedObject)
+            iv.SelectItem("y") : iv.Remove("y") : iv.Add("z", img)
+            Assert.Null(iv.GetSelectedObject)
         End Using
+        ' The form's end releases the items, removed ones too, from the shared Selected event.
+        Assert.Equal(0, SelectedSubscriptions(beta))
     End Sub
 
     <Fact>

@@ -26,8 +26,9 @@ Imports GraphicsObjects
 
 #Region " Internal"
     ''' <summary>
-    ''' Indexes held in intSelectedItm and intMouseOver are positions in AList, so they refer to
-    ''' different items once an earlier item is removed.
+    ''' Indexes held in intSelectedItm and intMouseOver are positions in AList; Remove moves
+    ''' intSelectedItm with its item, while intMouseOver may refer to another item once an earlier
+    ''' item is removed.
     ''' </summary>
     Protected AList As List(Of ImageItem)
 
@@ -172,7 +173,7 @@ Imports GraphicsObjects
 
     <System.ComponentModel.Browsable(False)> Public ReadOnly Property GetSelectedObject() As Object
         Get
-            ' -1, or an index left past the end by Remove or Clear, means nothing is selected.
+            ' -1, or an index past the end, means nothing is selected.
             ' Callers get Nothing plus an Information message.
             If intSelectedItm >= 0 And intSelectedItm < AList.Count Then
                 Return AList(intSelectedItm).objPtr
@@ -300,12 +301,20 @@ Imports GraphicsObjects
             RemoveHandler iitm.Selected, AddressOf On_ItemSelected
             RemoveHandler iitm.ItemFocused, AddressOf On_ItemFocused
 
+            ' The selection stays on its item: it is dropped with it, or moves up one place when an
+            ' earlier item goes.
+            If intSelectedItm = AList.IndexOf(iitm) Then
+                intSelectedItm = -1
+            ElseIf intSelectedItm > AList.IndexOf(iitm) Then
+                intSelectedItm -= 1
+            End If
             ' Taken out of both collections before the layout is recalculated, so the remaining
-            ' items close the gap.
+            ' items close the gap. Only the layout of AddCommon: its hooks are for added items.
             AList.Remove(iitm)
             HTbl.Remove(o)
 
-            AddCommon()
+            Me.ResizePreviewImage()
+            Me.UpdatePositions()
             RaiseEvent ItemRemoved(Me, New ItmEventArgs(iitm, o))
             iitm = Nothing
         Else

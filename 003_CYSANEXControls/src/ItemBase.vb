@@ -29,8 +29,21 @@ Public MustInherit Class ItemBase
         intBrushText = New SolidBrush(intForeColor)
         intFont = ParentControl.Font
         ' Every item subscribes to the one shared Seleccionable.Selected event, so a
-        ' double-click on any item reaches all items built with this base.
+        ' double-click on any item reaches all items built with this base. The host's end
+        ' releases it, see On_ParentDisposed.
         AddHandler Seleccionable.Selected, AddressOf OnSomeSelected
+    End Sub
+
+    ''' <summary>
+    ''' When the host control is disposed, the item leaves the shared event, which would keep it
+    ''' and its host alive, and frees its pen and brushes.
+    ''' </summary>
+    Protected Sub On_ParentDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles intParentControl.Disposed
+        RemoveHandler Seleccionable.Selected, AddressOf OnSomeSelected
+        intPen.Dispose()
+        intBrush.Dispose()
+        intBrushSelected.Dispose()
+        intBrushText.Dispose()
     End Sub
 
     Public Event Selected(ByVal sender As Object, ByVal e As EventArgs)
