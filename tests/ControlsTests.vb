@@ -365,6 +365,14 @@ Public Class ControlsTests
             Assert.Equal(-5, ud.Value)
             ud.Value = -3000
             Assert.Equal(-2005, ud.Value)
+            ' A pressed button fills with the BackColor given after construction (seen at its edge).
+            Dim up = CType(Member(ud, "BvBtnUp"), BVButton)
+            up.BackColor = Color.Red
+            up.BtnState = ButtonState.Pushed
+            Using bmp As New Bitmap(up.Width, up.Height), g = Graphics.FromImage(bmp)
+                up.Redraw(up, New PaintEventArgs(g, up.ClientRectangle))
+                Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(up.Width - 1, up.Height - 1).ToArgb)
+            End Using
         End Using
     End Sub
 

@@ -57,6 +57,7 @@ Public Class BVButton
     Protected intToolTipTex As String
     Protected intbrush As SolidBrush
     Protected intBtnState As ButtonState
+    Protected intReleasedState As ButtonState
     Protected intButtonStyle As EButtonStyle
     Protected intPushed As Boolean
     Protected intPushedIcon As Image
@@ -72,6 +73,7 @@ Public Class BVButton
 
     Public Sub New(ByVal Style As BtnStyle)
         MyBase.New()
+        Me.InitializeComponent()
         Me.intStyle = Style
         Me.Initialize()
     End Sub
@@ -82,6 +84,7 @@ Public Class BVButton
     ''' </summary>
     Public Sub New(ByVal ImageName As String)
         MyBase.New()
+        Me.InitializeComponent()
 
         'le presenta la imagen solicitada
         'verifica si existe, o, si no tiene imagen
@@ -110,8 +113,8 @@ Public Class BVButton
     End Sub
 
     ''' <summary>
-    ''' Every constructor calls this once, so Redraw is attached to Paint only once. The fill brush
-    ''' takes BackColor as it is now, so a later BackColor change does not alter the fill.
+    ''' Every constructor calls this once, so Redraw is attached to Paint only once. Redraw gives the
+    ''' fill brush the BackColor of the moment.
     ''' </summary>
     Protected Sub Initialize()
         Me.intbrush = New SolidBrush(Me.BackColor)
@@ -224,6 +227,7 @@ Public Class BVButton
     Public Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs) Implements IGraphicsBase.Redraw
         Dim tmpI As Integer
         Dim tmpP As Point
+        Me.intbrush.Color = Me.BackColor
 
         ' When another control forwards its Paint here, drawing happens at this button's Location
         ' in that control's coordinates. On its own Paint it draws from the origin.
@@ -254,15 +258,16 @@ Public Class BVButton
     End Sub
 
     ''' <summary>
-    ''' The release sets Flat, not the initial Normal, so after the first click the button keeps the
-    ''' flat look.
+    ''' The release gives back the state the button had before the press, Normal or the Flat a
+    ''' designer set.
     ''' </summary>
     Protected Sub On_MouseDown(ByVal sender As Object, ByVal m As MouseEventArgs) Handles Me.MouseDown
+        Me.intReleasedState = Me.intBtnState
         Me.intBtnState = ButtonState.Pushed
         Me.Refresh()
     End Sub
     Protected Sub On_MouseUp(ByVal sender As Object, ByVal m As MouseEventArgs) Handles Me.MouseUp
-        Me.intBtnState = ButtonState.Flat
+        Me.intBtnState = Me.intReleasedState
         Me.Refresh()
     End Sub
 
