@@ -56,6 +56,7 @@ Public Class MathFunctionsTests
         Assert.True(z.Parse("3-j4")) : Near(z, 3, -4)
         Assert.True(z.Parse("3 + j4")) : Near(z, 3, 4)
         Assert.True(z.Parse("-j*2")) : Near(z, 0, -2)
+        Assert.True(z.Parse("-1 + j*2")) : Near(z, -1, 2)
         Assert.True(z.Parse("5")) : Near(z, 5, 0)
         Assert.False(z.Parse("abc"))
         Dim tc As ComponentModel.TypeConverter = ComponentModel.TypeDescriptor.GetConverter(GetType(ComplexUndefinied))
@@ -77,6 +78,7 @@ Public Class MathFunctionsTests
         Near(BVMathFunctions.Power(z, C(0, 0)), 1, 0) : Near(BVMathFunctions.Power(C(0, 1), C(2, 0)), -1, 0)
         Near(New BVMathFunctions().Power(C(2, 0)), 2 ^ System.Math.E, 0)
         Near(BVMathFunctions.ArcTan(C(1, 0)), System.Math.PI / 4, 0) : Near(BVMathFunctions.ArcTanh(C(0.5, 0)), 0.549306144, 0)
+        Near(BVMathFunctions.ArcTan(C(-3, 0)), System.Math.Atan(-3), 0)
         Assert.Equal(1.0, BVMathFunctions.ComplexEsc(New ComplexPolar(1, 7)).Modulo)
         Assert.Equal(0.0, BVMathFunctions.ComplexEsc(New ComplexPolar(1, 4)).Modulo)
         Near(BVMathFunctions.ComplexEsc(C(-1, 0)), 0, 0) : Near(BVMathFunctions.ComplexRamp(C(2, 5)), 2, 0)
@@ -155,6 +157,10 @@ Public Class MathFunctionsTests
         Assert.Equal(2.5, BVStepUtil.IncPosToFromNegLowExp(3, False, 0.001), 5)
         Assert.Equal(8L, BVStepUtil.GetPowerOf2(5, True)) : Assert.Equal(4L, BVStepUtil.GetPowerOf2(6, False))
         Assert.Equal(5000000.0F, BVStepUtil.UpDwnOctavas(4200000, True))
+        ' Down from a decade unit halves it; a negative value steps by its magnitude, the direction swapped.
+        Assert.Equal(0.5F, BVStepUtil.UpDwnOctavas(1, False)) : Assert.Equal(0.05F, BVStepUtil.UpDwnOctavas(0.1, False))
+        Assert.Equal(-2000000.0F, BVStepUtil.UpDwnOctavas(-4200000, True)) : Assert.Equal(-5000000.0F, BVStepUtil.UpDwnOctavas(-4200000, False))
+        Assert.Equal(-1.0F, BVStepUtil.IncSameOrder(0.5, False, False))
     End Sub
 
     <Fact>
@@ -162,6 +168,8 @@ Public Class MathFunctionsTests
         Assert.Equal(0.0000047, BVStrMath.DecodeMultiplos("4,7u"), 10)
         Assert.Equal(1500.0F, BVStrMath.DecodeMultiplos("1.5k")) : Assert.False(BVStrMath.Error)
         Assert.Equal(-1.0F, BVStrMath.DecodeMultiplos("abc")) : Assert.True(BVStrMath.Error)
+        Assert.Equal(-1500.0F, BVStrMath.DecodeMultiplos("-1,5k")) : Assert.Equal(500.0F, BVStrMath.DecodeMultiplos(".5k"))
+        Assert.Equal(-500.0F, BVStrMath.DecodeMultiplos("-,5k"))
         ' Multiplos writes its numbers with CStr, which follows the culture, so it is fixed here.
         Dim old As Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture

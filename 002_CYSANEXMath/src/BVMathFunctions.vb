@@ -1122,6 +1122,8 @@ Public NotInheritable Class BVMathFunctions
         LocCambio2.Imaginary = -Z1.Real
         LocCambio2 = Division(LocCambio, LocCambio2)
         LocCambio2 = Ln(LocCambio2)
+        ' Ln's phase is in [0, 2*Pi); the principal one in (-Pi, Pi] keeps the result in (-Pi/2, Pi/2].
+        LocCambio2.Imaginary = ShrinkAngle(LocCambio2.Imaginary, False)
         LocCambio.Real = 0
         LocCambio.Imaginary = -0.5
         local = Product(LocCambio2, LocCambio)

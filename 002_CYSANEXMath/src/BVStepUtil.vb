@@ -167,9 +167,9 @@ Public Class BVStepUtil
             ElseIf Arriba = False And Valor = 1 Then
                 IncSameOrder = divisor * (CLng(Valor) \ CLng(divisor)) - divisor
             ElseIf Arriba = False Then
-                ' Within one divisor of the divisor itself, the result stops at the divisor
+                ' Within one divisor above the divisor itself, the result stops at the divisor
                 ' instead of dropping to 0. Example: 150 down gives 100, while 350 down gives 200.
-                If System.Math.Abs(Valor - divisor) < divisor Then
+                If Valor > divisor AndAlso System.Math.Abs(Valor - divisor) < divisor Then
                     IncSameOrder = divisor
                 Else
                     Return divisor * (CLng(Valor) \ CLng(divisor)) - divisor
@@ -369,6 +369,8 @@ Public Class BVStepUtil
 
     'Funcion que retorna el valor de la enésicma octava 
     Public Shared Function UpDwnOctavas(ByVal Valor As Single, ByVal Arriba As Boolean) As Single
+        ' A negative value is stepped by its magnitude with the direction swapped, as in IncPosOrNegExp.
+        If Valor < 0 Then Return -UpDwnOctavas(-Valor, Not Arriba)
 
         Dim intOrder, intDecimos, intOctavas As Single
         ' Zero has no logarithm, so order 0 is used instead.
@@ -405,7 +407,7 @@ Public Class BVStepUtil
             ' Example: 3000000 gives intOctavas 3, so the result is 2000000. 2000000 gives
             ' 1000000, and 1000000 gives 500000.
             If intOctavas <= 1 Then         '0,9 se pasa a 400000 
-                intDecimos = Int(intDecimos / 2)
+                intDecimos = intDecimos / 2
             ElseIf intOctavas <= 2 Then      '0,9 se pasa a 400000 
                 intDecimos = intDecimos
             ElseIf intOctavas <= 5 Then      '1,8 se pasa a 0,5 son escalas 

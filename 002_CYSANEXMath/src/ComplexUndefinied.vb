@@ -289,7 +289,8 @@ Public Structure ComplexUndefinied
             Strs(5) = "-j"
             Strs(6) = "+ j"
             Strs(7) = "j"
-            str = Trim(str)
+            ' Spaces are dropped, so "-1 + j*2" meets "+j*" rather than the bare "j*".
+            str = Replace(str, " ", "")
             Dim i As Integer
             Dim leftsize As Integer
             For i = 0 To Strs.GetUpperBound(0)

@@ -84,10 +84,11 @@ End Enum
          ' it cannot read. If the text of that number is as long as the input, nothing follows it.
          ' Example: "1.5k" gives 1.5, three characters against four.
          MiNumero = Val(Valor.Trim)  'Verifico si puede expresarse como un valor numerico
+         If Valor.Trim Like ".*" Or Valor.Trim Like "-.*" Then MiNumero = Replace(MiNumero, "0", "", 1, 1) ' Val writes ".5" as "0.5"
          If Len(MiNumero) = Len(Valor.Trim) Then
             Return CSng(MiNumero)
          End If
-         If Valor Like "-*" Then
+         If Valor Like "-*" And Not (Valor Like "*,*") Then ' a comma decimal is left to the comma branch
             MiNumero = Right(Valor, Len(Valor) - 1)    'Es negativo . Quito el signo 
          End If
          ' Exactly one character after the number is taken as the prefix symbol, e.g. the "k" of
