@@ -50,9 +50,9 @@ Public Structure Range
 
   Public Property Expresion() As String
     Get
-      ' Bounds are written with metric prefixes at 2 significant figures, and Parse reads them
-      ' back through DecodeMultiplos.
-      Return "(" & BVStrMath.Multiplos(intMin, 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas) & ";" & BVStrMath.Multiplos(intMax, 2, BVStrMath.TypeOfDecimales.TCifrasSignificativas) & ")"
+      ' Bounds are written with metric prefixes at 10 significant figures, every figure of an
+      ' Integer, and Parse reads them back through DecodeMultiplos.
+      Return "(" & BVStrMath.Multiplos(intMin, 9, BVStrMath.TypeOfDecimales.TCifrasSignificativas) & ";" & BVStrMath.Multiplos(intMax, 9, BVStrMath.TypeOfDecimales.TCifrasSignificativas) & ")"
     End Get
     Set(ByVal value As String)
       ' A failed parse is ignored and leaves the range unchanged.
@@ -195,13 +195,27 @@ Public Class RangeConverter
     Return MyBase.CanConvertFrom(context, sourceType)
   End Function
 
+  ' The type the converter was made for: TypeDescriptor hands it over, a Range or a RangeF.
+  Private intType As Type = GetType(RangeF)
+
+  Public Sub New()
+  End Sub
+
+  Public Sub New(ByVal type As Type)
+    intType = type
+  End Sub
+
   ''' <summary>
-  ''' The result is always a RangeF. Text that RangeF.Parse rejects is passed to StringConverter.
+  ''' The result is a Range for a Range, else a RangeF. Text that Parse rejects is passed to
+  ''' StringConverter.
   ''' </summary>
   Public Overrides Function ConvertFrom(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object) As Object
-    Dim Rng As RangeF
+    Dim Rng As RangeF, RngI As Range
     If TypeOf (value) Is String Then
       Try
+        If intType Is GetType(Range) Then
+          If RngI.Parse(value) Then Return RngI Else Return MyBase.ConvertFrom(context, culture, value)
+        End If
         If Rng.Parse(value) Then Return Rng Else Return MyBase.ConvertFrom(context, culture, value)
       Catch ex As Exception
         Return MyBase.ConvertFrom(context, culture, value)

@@ -302,6 +302,7 @@ Public Class Singularity : Inherits Parameter : Implements ICloneable
 
     Public Sub IncrementOrder()
         intOrder += 1
+        If Not intConjugate Is Nothing Then intConjugate.intOrder = intOrder ' as the Order setter does
 
         RaiseDataChanged(New EventArgs)
     End Sub
@@ -311,6 +312,7 @@ Public Class Singularity : Inherits Parameter : Implements ICloneable
         ' order unchanged.
         If intOrder > 1 Then
             intOrder -= 1
+            If Not intConjugate Is Nothing Then intConjugate.intOrder = intOrder
             RaiseDataChanged(New EventArgs)
         Else
             MessageManager.Send(Me, New MessageEventArgs("Order must be greater than Zero", MessageEventArgs.EMessageType.Advice))
