@@ -152,7 +152,7 @@ Public Class MathFunctionsTests
         Assert.Equal(135.0F, BVStepUtil.UpDown45Degrees(100, True)) : Assert.Equal(-135.0F, BVStepUtil.UpDown45Degrees(-100, False))
         Assert.Equal(10.0F, BVStepUtil.IncPosToFromNegExp(5, True, 0.001)) : Assert.Equal(-2.0F, BVStepUtil.IncPosToFromNegExp(-5, True, 0.001))
         Assert.Equal(-0.001, BVStepUtil.IncPosToFromNegExp(0, False, 0.001), 6)
-        Assert.Equal(400.0F, BVStepUtil.IncSameOrder(350, True, False)) : Assert.Equal(200.0F, BVStepUtil.IncSameOrder(350, False, False))
+        Assert.Equal(400.0F, BVStepUtil.IncSameOrder(350, True, False)) : Assert.Equal(300.0F, BVStepUtil.IncSameOrder(350, False, False))
         Assert.Equal(2.5, BVStepUtil.IncPosToFromNegLowExp(2.3, True, 0.001), 5)
         Assert.Equal(2.5, BVStepUtil.IncPosToFromNegLowExp(3, False, 0.001), 5)
         Assert.Equal(8L, BVStepUtil.GetPowerOf2(5, True)) : Assert.Equal(4L, BVStepUtil.GetPowerOf2(6, False))
@@ -160,7 +160,8 @@ Public Class MathFunctionsTests
         ' Down from a decade unit halves it; a negative value steps by its magnitude, the direction swapped.
         Assert.Equal(0.5F, BVStepUtil.UpDwnOctavas(1, False)) : Assert.Equal(0.05F, BVStepUtil.UpDwnOctavas(0.1, False))
         Assert.Equal(-2000000.0F, BVStepUtil.UpDwnOctavas(-4200000, True)) : Assert.Equal(-5000000.0F, BVStepUtil.UpDwnOctavas(-4200000, False))
-        Assert.Equal(-1.0F, BVStepUtil.IncSameOrder(0.5, False, False))
+        ' A step goes the way asked to the next whole multiple, whatever the fraction.
+        Assert.Equal(0.0F, BVStepUtil.IncSameOrder(0.5, False, False)) : Assert.Equal(2.0F, BVStepUtil.IncSameOrder(1.5, True, False))
     End Sub
 
     <Fact>

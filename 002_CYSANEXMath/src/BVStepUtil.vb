@@ -161,18 +161,18 @@ Public Class BVStepUtil
             'Calculaos el nuevo limite limite 
             If Arriba = True Then
 
-                ' Example: 350 has Orden about 2.54 and divisor 100. Stepping up gives 100 * (350
-                ' \ 100) + 100 = 400.
-                IncSameOrder = divisor * (CLng(Valor) \ CLng(divisor)) + divisor
+                ' Example: 350 has Orden about 2.54 and divisor 100. Stepping up gives 100 *
+                ' Floor(3.5) + 100 = 400.
+                IncSameOrder = divisor * System.Math.Floor(Valor / divisor) + divisor
             ElseIf Arriba = False And Valor = 1 Then
                 IncSameOrder = divisor * (CLng(Valor) \ CLng(divisor)) - divisor
             ElseIf Arriba = False Then
-                ' Within one divisor above the divisor itself, the result stops at the divisor
-                ' instead of dropping to 0. Example: 150 down gives 100, while 350 down gives 200.
+                ' Within one divisor above the divisor itself, the result stops at the divisor.
+                ' Example: 150 down gives 100, and 350 down gives 100 * Ceiling(3.5) - 100 = 300.
                 If Valor > divisor AndAlso System.Math.Abs(Valor - divisor) < divisor Then
                     IncSameOrder = divisor
                 Else
-                    Return divisor * (CLng(Valor) \ CLng(divisor)) - divisor
+                    Return divisor * System.Math.Ceiling(Valor / divisor) - divisor
                 End If
             ElseIf Valor = 0 And Arriba Then
                 Return 1
