@@ -79,6 +79,7 @@ Public Class MathFunctionsTests
         Near(New BVMathFunctions().Power(C(2, 0)), 2 ^ System.Math.E, 0)
         Near(BVMathFunctions.ArcTan(C(1, 0)), System.Math.PI / 4, 0) : Near(BVMathFunctions.ArcTanh(C(0.5, 0)), 0.549306144, 0)
         Near(BVMathFunctions.ArcTan(C(-3, 0)), System.Math.Atan(-3), 0)
+        Near(BVMathFunctions.Power(C(-4, 0), C(0.5, 0)), 0, 2) : Near(C(-4, 0) ^ 0.5, 0, 2)
         Assert.Equal(1.0, BVMathFunctions.ComplexEsc(New ComplexPolar(1, 7)).Modulo)
         Assert.Equal(0.0, BVMathFunctions.ComplexEsc(New ComplexPolar(1, 4)).Modulo)
         Near(BVMathFunctions.ComplexEsc(C(-1, 0)), 0, 0) : Near(BVMathFunctions.ComplexRamp(C(2, 5)), 2, 0)

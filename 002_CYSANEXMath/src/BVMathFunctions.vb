@@ -885,9 +885,9 @@ Public NotInheritable Class BVMathFunctions
                     Local1ComplD.Imaginary = 0
                 End If
             Else
-                ' A real base with a real exponent goes through Math.Pow. A negative base with a
-                ' non-integral exponent therefore returns NaN rather than a complex root.
-                If Z2.Imaginary = 0 Then
+                ' A real base with a real exponent goes through Math.Pow, a negative base only with a
+                ' whole exponent: with any other it takes the exp(z2 * ln z1) branch, a complex root.
+                If Z2.Imaginary = 0 And (Z1.Real > 0 Or Z2.Real = Int(Z2.Real)) Then
                     If Z2.Real = 0 Then
                         '  Base real y exponente real cero
 

@@ -473,7 +473,7 @@ Public Structure ComplexUndefinied
     ''' <summary>
     ''' Special cases: an exponent of zero gives 1, including 0^0. A zero base with any nonzero
     ''' exponent gives 0. A real base with a real exponent uses Math.Pow with an imaginary part of
-    ''' zero.
+    ''' zero, a negative base only with a whole exponent.
     ''' </summary>
     Public Overloads Shared Operator ^(ByVal Z1 As ComplexUndefinied, ByVal Z2 As ComplexUndefinied) As ComplexUndefinied
         Dim C As ComplexUndefinied
@@ -492,7 +492,7 @@ Public Structure ComplexUndefinied
                     C.Imaginary = 0
                 End If
             Else
-                If Z2.Imaginary = 0 Then
+                If Z2.Imaginary = 0 And (Z1.Real > 0 Or Z2.Real = Int(Z2.Real)) Then
                     If Z2.Real = 0 Then
                         C.Real = 1
                         C.Imaginary = 0
