@@ -295,8 +295,8 @@ Public Structure ComplexUndefinied
             Dim leftsize As Integer
             For i = 0 To Strs.GetUpperBound(0)
                 leftsize = InStr(str, Strs(i))
-                ' leftsize is the 1-based position of the token. For "3 +j*4" (length 6) it is 3:
-                ' the left 2 characters give 3, and the right 6 - 3 - 3 + 1 = 1 character gives 4.
+                ' leftsize is the 1-based position of the token. For "3+j*4" (length 5) it is 2:
+                ' the left 1 character gives 3, and the right 5 - 3 - 2 + 1 = 1 character gives 4.
                 If leftsize > 0 Then
                     Dim sign As Double = 1
                     If Strs(i).StartsWith("-") Then sign = -1
