@@ -289,13 +289,14 @@ Public Structure ComplexUndefinied
             Strs(5) = "-j"
             Strs(6) = "+ j"
             Strs(7) = "j"
-            str = Trim(str)
+            ' Spaces are dropped, so "-1 + j*2" meets "+j*" rather than the bare "j*".
+            str = Replace(str, " ", "")
             Dim i As Integer
             Dim leftsize As Integer
             For i = 0 To Strs.GetUpperBound(0)
                 leftsize = InStr(str, Strs(i))
-                ' leftsize is the 1-based position of the token. For "3 +j*4" (length 6) it is 3:
-                ' the left 2 characters give 3, and the right 6 - 3 - 3 + 1 = 1 character gives 4.
+                ' leftsize is the 1-based position of the token. For "3+j*4" (length 5) it is 2:
+                ' the left 1 character gives 3, and the right 5 - 3 - 2 + 1 = 1 character gives 4.
                 If leftsize > 0 Then
                     Dim sign As Double = 1
                     If Strs(i).StartsWith("-") Then sign = -1
@@ -472,7 +473,7 @@ Public Structure ComplexUndefinied
     ''' <summary>
     ''' Special cases: an exponent of zero gives 1, including 0^0. A zero base with any nonzero
     ''' exponent gives 0. A real base with a real exponent uses Math.Pow with an imaginary part of
-    ''' zero.
+    ''' zero, a negative base only with a whole exponent.
     ''' </summary>
     Public Overloads Shared Operator ^(ByVal Z1 As ComplexUndefinied, ByVal Z2 As ComplexUndefinied) As ComplexUndefinied
         Dim C As ComplexUndefinied
@@ -491,7 +492,7 @@ Public Structure ComplexUndefinied
                     C.Imaginary = 0
                 End If
             Else
-                If Z2.Imaginary = 0 Then
+                If Z2.Imaginary = 0 And (Z1.Real > 0 Or Z2.Real = Int(Z2.Real)) Then
                     If Z2.Real = 0 Then
                         C.Real = 1
                         C.Imaginary = 0
