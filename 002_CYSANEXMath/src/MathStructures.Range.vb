@@ -50,8 +50,8 @@ Public Structure Range
 
   Public Property Expresion() As String
     Get
-      ' Bounds are written with metric prefixes at 10 significant figures, every figure of an
-      ' Integer, and Parse reads them back through DecodeMultiplos.
+      ' Bounds are written with metric prefixes and up to 9 decimals, enough for every figure of
+      ' an Integer, and Parse reads them back through DecodeMultiplos.
       Return "(" & BVStrMath.Multiplos(intMin, 9, BVStrMath.TypeOfDecimales.TCifrasSignificativas) & ";" & BVStrMath.Multiplos(intMax, 9, BVStrMath.TypeOfDecimales.TCifrasSignificativas) & ")"
     End Get
     Set(ByVal value As String)
