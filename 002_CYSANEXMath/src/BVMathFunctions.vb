@@ -314,10 +314,10 @@ Public NotInheritable Class BVMathFunctions
         intDY = intDX
         cBase = calcObj.Calc(New ComplexUndefinied(z1.Real - intDX, z1.Imaginary))
         cmas = calcObj.Calc(New ComplexUndefinied(z1.Real + intDX, z1.Imaginary))
-        cresta = [Sub](cmas, cBase)
-        ' The difference comes from a step along the real axis only and is divided by the complex
-        ' step intDX + i*intDX.
-        Return Division(cresta, New ComplexUndefinied(intDX, intDY))
+        cresta = Add(cmas, cBase)
+        ' The sum of the differential areas f(z1 - intDX) * intDX and f(z1 + intDX) * intDX, taken
+        ' along the real axis.
+        Return Product(cresta, New ComplexUndefinied(intDX, 0))
     End Function
 
 
@@ -1097,7 +1097,7 @@ Public NotInheritable Class BVMathFunctions
             Log.Real = -BVMathFunctions.intOverflow
             BVMathFunctions.PointResult = PointDescriptor.pOverflow
         End If
-        Log.Imaginary = Angle(Z1, True)
+        Log.Imaginary = Angle(Z1, True) / cteLn10
     End Function
 
     ' "Función " Log " decimal (Complejo Polar)
@@ -1108,7 +1108,7 @@ Public NotInheritable Class BVMathFunctions
             Log.Real = -BVMathFunctions.intOverflow
             BVMathFunctions.PointResult = PointDescriptor.pOverflow
         End If
-        Log.Imaginary = Z1.Angulo
+        Log.Imaginary = Z1.Angulo / cteLn10
     End Function
     '⇒ ArcTan(z) 
     ' (i/2)*[(Ln (1-i*z) + (Ln(1/(i*z+1))]
@@ -1673,12 +1673,13 @@ Public NotInheritable Class BVMathFunctions
     ' Devuelve la parte fraccionaria del logaritmo en base 10 del valor v.
     Public Shared Function BetweenDecadePercent(ByVal v As Double) As Double
         ' Devuelve la logmantiza en base 10
-        If v > 0 Then
+        If Not v < 0 Then
+            ' Zero has no decade: Log10 gives -Infinity and the result is NaN.
             BetweenDecadePercent = System.Math.Log10(v)
             ' Fractional part of log10. 250 gives 2.398, so the result is 0.398.
             BetweenDecadePercent = BetweenDecadePercent - System.Math.Floor(BetweenDecadePercent)
         Else
-            ' Negative values use their magnitude. Callers must pass a nonzero v.
+            ' Negative values use their magnitude.
             Return BetweenDecadePercent(-v)
         End If
     End Function
@@ -1948,7 +1949,7 @@ localEnd:
     End Sub
 
     ' Método swap A y B
-    Public Shared Sub SWAP(ByVal a As Object, ByVal b As Object)
+    Public Shared Sub SWAP(ByRef a As Object, ByRef b As Object)
         Dim Temp As Object
 
         Temp = a
