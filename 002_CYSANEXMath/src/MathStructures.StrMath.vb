@@ -91,8 +91,8 @@ End Enum
             MiNumero = Right(Valor, Len(Valor) - 1)    'Es negativo . Quito el signo 
          End If
          ' Exactly one character after the number is taken as the prefix symbol, e.g. the "k" of
-         ' "5k".
-         If Len(MiNumero) + 1 = Len(Valor.Trim) Then
+         ' "5k" or of "1.0k", whose trailing zero Val drops. A comma decimal is read further down.
+         If (Len(MiNumero) + 1 = Len(Valor.Trim) Or IsNumeric(Left(Valor.Trim, Len(Valor.Trim) - 1))) And Not (Valor Like "*,*") Then
             MiNumero = Right(Valor, 1)
          ElseIf Len(MiNumero) + 3 = Len(Valor) And Not (Valor Like "*,*") Then 'Tiene simbolos E+xx  sin signo entre E y xx
             MiNumero = Right(Valor, 3)
