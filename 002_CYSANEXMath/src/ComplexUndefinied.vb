@@ -326,6 +326,7 @@ Public Structure ComplexUndefinied
         End Try
     End Function
     Public Function GetConjugated() As ComplexUndefinied
+        If intETypeOfComplex = ETypeOfComplex.Polar Then Return New ComplexUndefinied(New CYSANEX.Math.ComplexPolar(intX, -intY))
         Return New ComplexUndefinied(intX, -CDbl(intY))
     End Function
     ''' <summary>

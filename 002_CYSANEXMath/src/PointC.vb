@@ -21,7 +21,7 @@ Public Structure PointC
         intX = initX
     End Sub
     Public Sub New(ByVal initComplexU As CYSANEX.Math.ComplexUndefinied, ByVal initX As Double)
-        If Z.TypeOfComplex = ETypeOfComplex.Binomical Then
+        If initComplexU.TypeOfComplex = ETypeOfComplex.Binomical Then
             Z.Binomical = initComplexU.Binomical
         Else
             Z.Polar = initComplexU.Polar
