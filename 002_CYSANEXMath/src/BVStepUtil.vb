@@ -375,7 +375,7 @@ Public Class BVStepUtil
         If Not Valor = 0 Then
             intOrder = CSng(System.Math.Log10(System.Math.Abs(Valor)))
         Else
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             intOrder = 0
         End If
         ' Steps follow the 1-2-5 sequence per decade. intOctavas is the value over its decade,
@@ -395,7 +395,7 @@ Public Class BVStepUtil
                 'Octavas pero ..... 
                 intDecimos = 2 * intDecimos '1000000 
             Else
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             End If
         Else
             'Si es abajo 
