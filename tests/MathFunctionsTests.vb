@@ -34,7 +34,7 @@ Public Class MathFunctionsTests
         Near(z + C(1, -1), 4, 3) : Near(z - 1, 2, 4) : Near(z * C(1, -1), 7, 1)
         Near(z / C(0, 2), 2, -1.5) : Near(z ^ 2, -7, 24)
         Assert.True(z = C(3, 4) AndAlso z <> z.GetConjugated() AndAlso z.GetConjugated() = C(3, -4))
-        Near(New ComplexUndefinied(z.Polar), 3, 4)
+        Near(New ComplexUndefinied(z.Polar), 3, 4) : Near(New ComplexUndefinied(z.Polar).GetConjugated(), 3, -4)
         Assert.Equal(4, New ComplexUndefinied(z.Polar).Binomical.Imaginario, 9)
         ' The setters keep the other component.
         z.Module = 10 : Near(z, 6, 8)
@@ -74,6 +74,8 @@ Public Class MathFunctionsTests
         Near(BVMathFunctions.Sinh(z), 0.634963915, 1.298457581) : Near(BVMathFunctions.Cosh(z), 0.833730025, 0.988897706)
         Near(BVMathFunctions.Sinc(C(0, 0)), 1, 0)
         Near(BVMathFunctions.Ln(C(-1, 0)), 0, System.Math.PI) : Near(BVMathFunctions.Log(C(100, 0)), 2, 0)
+        Near(BVMathFunctions.Log(C(-1, 0)), 0, System.Math.PI / System.Math.Log(10))
+        Near(BVMathFunctions.Log(New ComplexPolar(1, System.Math.PI)), 0, System.Math.PI / System.Math.Log(10))
         Near(BVMathFunctions.Power(z, C(0, 0)), 1, 0) : Near(BVMathFunctions.Power(C(0, 1), C(2, 0)), -1, 0)
         Near(New BVMathFunctions().Power(C(2, 0)), 2 ^ System.Math.E, 0)
         Near(BVMathFunctions.ArcTan(C(1, 0)), System.Math.PI / 4, 0) : Near(BVMathFunctions.ArcTanh(C(0.5, 0)), 0.549306144, 0)
@@ -107,6 +109,8 @@ Public Class MathFunctionsTests
         Assert.Equal(8 / 3, BVMathFunctions.IntSimpson(0, 2, 2, f), 9)
         Near(BVMathFunctions.ComplexDerivade(C(3, 4), AddressOf f.CalcU), 6, 8)
         Near(BVMathFunctions.ComplexDifferencialArea(C(0, 0), C(2, 0), f), 4, 0)
+        ' (f(z - d) + f(z + d)) * d with the step d = |z| / 10000.
+        Near(BVMathFunctions.ComplexIntegral(C(3, 4), f), -0.007, 0.024)
     End Sub
 
     <Fact>
@@ -143,6 +147,9 @@ Public Class MathFunctionsTests
         Assert.Equal(100.0, BVMathFunctions.Exp10(2)) : Assert.Equal(40.0, BVMathFunctions.DeciBell(100))
         Assert.Equal(100.0, BVMathFunctions.InvDeciBell(40))
         Assert.Equal(8L, BVMathFunctions.NextPowerOfTwo(5)) : Assert.Equal(4L, BVMathFunctions.PreviousPowerOfTwo(6))
+        Assert.True(Double.IsNaN(BVMathFunctions.BetweenDecadePercent(0)))
+        Dim a As Object = 1, b As Object = 2
+        BVMathFunctions.SWAP(a, b) : Assert.True(a = 2 AndAlso b = 1)
     End Sub
 
     <Fact>
@@ -162,6 +169,9 @@ Public Class MathFunctionsTests
         Assert.Equal(0.0000047, BVStrMath.DecodeMultiplos("4,7u"), 10)
         Assert.Equal(1500.0F, BVStrMath.DecodeMultiplos("1.5k")) : Assert.False(BVStrMath.Error)
         Assert.Equal(-1.0F, BVStrMath.DecodeMultiplos("abc")) : Assert.True(BVStrMath.Error)
+        ' Trailing zeros, and a comma decimal after a minus sign.
+        Assert.Equal(1000.0F, BVStrMath.DecodeMultiplos("1.0k"))
+        Assert.Equal(-0.0000047, BVStrMath.DecodeMultiplos("-4,7u"), 10) : Assert.False(BVStrMath.Error)
         ' Multiplos writes its numbers with CStr, which follows the culture, so it is fixed here.
         Dim old As Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
