@@ -20,7 +20,6 @@ Imports System.Collections
 
     Protected tlbar As BVToolbar
     Protected Alist As ArrayList
-    Private TEnum As ArrayListEnumerator
 #End Region
 
 #Region "Events definition"
@@ -33,8 +32,6 @@ Imports System.Collections
         MyBase.New()
         tlbar = owner
         Alist = New ArrayList
-        ' The enumerator is built on Alist, so the list must exist first.
-        TEnum = New ArrayListEnumerator(Alist)
     End Sub
 
 #End Region

@@ -234,10 +234,6 @@ Public MustInherit Class BVCollectionBase
 
     ' Standard Variables used by most implementations.
     Protected Alist As New ArrayList
-    ''' <summary>
-    ''' A temporary enumerator that was traditionally used instead of actual enumerators.
-    ''' </summary>
-    Protected Tenum As New ArrayListEnumerator(Alist)
 
 #Region "BVCollectionBase basic extended implementation."
     ' This of cause follow standard practice in .Net with For - Index pairs as the object of the collection.
