@@ -67,7 +67,13 @@ Public Class ControlsTests
             iv.Add("b", New Bitmap(64, 48), "beta")
             iv.Add(pic)
             Assert.Equal(1, SelectedSubscriptions(iv))
-            Assert.Equal({New Rectangle(10, 5, 64, 48), New Rectangle(10, 74, 64, 48), New Rectangle(10, 143, 64, 48)}, iv.Items.Select(Function(i) i.Rectangle))
+            ' An item is its 48 px thumbnail, 2 px and a caption line of the viewer's font, which
+            ' is measured here, as it differs between machines; items lie 5 px apart.
+            Dim pitch As Integer
+            Using g = iv.CreateGraphics()
+                pitch = CInt(50 + g.MeasureString("alpha", iv.Font).Height) + 5
+            End Using
+            Assert.Equal({New Rectangle(10, 5, 64, 48), New Rectangle(10, 5 + pitch, 64, 48), New Rectangle(10, 5 + 2 * pitch, 64, 48)}, iv.Items.Select(Function(i) i.Rectangle))
             Assert.Equal({"added alpha a", "added beta b", "added gamma " & pic.ToString}, log)
 
             ' The items overflow the 160 px control: scrolling moves them up.
@@ -332,7 +338,10 @@ Public Class ControlsTests
             Using bmp As New Bitmap(200, 20), g = Graphics.FromImage(bmp)
                 Dim m As New MeasureItemEventArgs(g, 1, 0)
                 Raise(fc, "OnMeasureItem", m)
-                Assert.InRange(m.ItemHeight, 1, 20)
+                ' A row is one line of its own family at 10 pt, measured here, plus 1.
+                Using f As New Font(CStr(fc.Items(1)), 10), cg = fc.CreateGraphics()
+                    Assert.Equal(CInt(cg.MeasureString(f.Name, f).Height) + 1, m.ItemHeight)
+                End Using
                 Raise(fc, "OnDrawItem", New DrawItemEventArgs(g, fc.Font, New Rectangle(0, 0, 200, m.ItemHeight), 1, DrawItemState.None))
             End Using
         End Using

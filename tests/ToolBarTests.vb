@@ -318,12 +318,18 @@ Public Class ToolBarTests
             Assert.Equal(SystemColors.Info, pop.BackColor)
             Snap(tip)
             Assert.Equal(Color.Red.ToArgb, Snap(tip).GetPixel(20, 20).ToArgb)
-            Assert.Equal(54, tip.Height)
+            ' One line: the text's top (40, under the image) plus a line of the tip's own font,
+            ' measured here, as the font standing in for Arial differs between machines.
+            Dim oneLine As Integer
+            Using g = Graphics.FromImage(New Bitmap(1, 1))
+                oneLine = CInt(40 + g.MeasureString("Hello", CType(Member(tip, "intFont"), Font)).Height)
+            End Using
+            Assert.Equal(oneLine, tip.Height)
             Assert.Equal(tip.Size, pop.ClientSize)
             ' A shown tip paints its new text at once.
             Application.DoEvents()
             tip.Text = "Hello there, here is a longer text that takes more lines"
-            Assert.True(tip.Height > 54)
+            Assert.True(tip.Height > oneLine)
             Fire(Member(tip, "BtnClose"), "OnClick", EventArgs.Empty)
             Assert.False(pop.Visible)
 
