@@ -20,6 +20,9 @@ Public Class MathStructuresTests
         Dim r As New Range("(1k;2,5k)")
         Assert.Equal(1000, r.Min) : Assert.Equal(2500, r.Max) : Assert.Equal(1750, r.Center)
         Assert.True(r = New Range(r.Expresion)) : Assert.True(New Range(-123, 45678) = New Range(New Range(-123, 45678).Expresion))
+        For Each v In {10000001, -12345678, Integer.MaxValue, Integer.MinValue}
+            Assert.Equal(New Range(0, v), New Range(New Range(0, v).Expresion))
+        Next
         Assert.True(r.Contains(2500)) : Assert.False(r.Contains(999))
         Dim f As New RangeF("(1k;2,5k)")
         Assert.Equal(1750.0!, f.Center) : Assert.True(f.Contains(1000))

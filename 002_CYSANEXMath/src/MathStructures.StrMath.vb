@@ -64,7 +64,7 @@ End Enum
    ''' <para>1.5e-3 = 0.0015</para>
    ''' <para>1e3   = 1000</para>
    ''' </remarks>
-   Public Shared Function DecodeMultiplos(ByVal Valor As String) As Single
+   Public Shared Function DecodeMultiplos(ByVal Valor As String) As Double
       Dim MiNumero As String
       Dim MiSimbolo As String
       Dim Pos1 As Integer
@@ -77,7 +77,7 @@ End Enum
          BlnError = False
 
          If IsNumeric(Valor) Then
-            Return CSng(Valor)
+            Return CDbl(Valor)
          End If
 
          ' Val reads the leading number with "." as decimal point and stops at the first character
@@ -86,7 +86,7 @@ End Enum
          MiNumero = Val(Valor.Trim)  'Verifico si puede expresarse como un valor numerico
          If Valor.Trim Like ".*" Or Valor.Trim Like "-.*" Then MiNumero = Replace(MiNumero, "0", "", 1, 1) ' Val writes ".5" as "0.5"
          If Len(MiNumero) = Len(Valor.Trim) Then
-            Return CSng(MiNumero)
+            Return CDbl(MiNumero)
          End If
          If Valor Like "-*" Then
             MiNumero = Right(Valor, Len(Valor) - 1)    'Es negativo . Quito el signo 
@@ -103,33 +103,33 @@ End Enum
 
          ' Only lower-case "m" is milli, because "M" is mega. "T" is accepted only in upper case.
          If MiNumero = "m" Then   'mili
-            Return Val(Valor) * 0.001!
+            Return Val(Valor) * 0.001
          ElseIf MiNumero = "u" Or MiNumero = "U" Then 'micro
-            Return Val(Valor) * 1.0E-6!
+            Return Val(Valor) * 1.0E-6
          ElseIf MiNumero = "n" Or MiNumero = "N" Then 'nano
-            Return Val(Valor) * 1.0E-9!
+            Return Val(Valor) * 1.0E-9
          ElseIf MiNumero = "p" Or MiNumero = "P" Then
-            Return Val(Valor) * 1.0E-12!
+            Return Val(Valor) * 1.0E-12
          ElseIf MiNumero = "f" Or MiNumero = "F" Then
-            Return Val(Valor) * 1.0E-15!
+            Return Val(Valor) * 1.0E-15
          ElseIf MiNumero = "a" Or MiNumero = "A" Then
-            Return Val(Valor) * 1.0E-18!
+            Return Val(Valor) * 1.0E-18
          ElseIf MiNumero = "K" Or MiNumero = "k" Then 'kilo
-            Return Val(Valor) * 1000!
+            Return Val(Valor) * 1000
          ElseIf MiNumero = "M" Then   'mega
-            Return Val(Valor) * 1000000!
+            Return Val(Valor) * 1000000
          ElseIf MiNumero = "G" Or MiNumero = "g" Then   'giga
-            Return Val(Valor) * 1.0E+9!
+            Return Val(Valor) * 1.0E+9
          ElseIf MiNumero = "T" Then
-            Return Val(Valor) * 1.0E+12!
+            Return Val(Valor) * 1.0E+12
          ElseIf Valor Like "*,*" Then
             Pos1 = InStr(1, Valor, ",", CompareMethod.Text)
             Parte1 = Left(Valor, Pos1 - 1)   'parte entera
             Parte2 = Right(Valor, Len(Valor) - Pos1)  'parte decimal
             MiNumero = DecodeMultiplos(Parte1 + "." + Parte2)
-            Return CSng(MiNumero)
+            Return CDbl(MiNumero)
          ElseIf Valor Like "*.*" Then
-            ' The text is converted to Single on return. If that fails, the Catch below reports
+            ' The text is converted to Double on return. If that fails, the Catch below reports
             ' the error.
             Return Valor
          Else
