@@ -106,10 +106,14 @@ Public Class ControlsTests
             iv.SelectItem(pic)
             beta = iv.Item("b")
             iv.Remove("b")
-            ' The selection stays on its item; the removed item is left unhooked.
+            ' The selection stays on its item; the removed item is left unhooked and leaves the
+            ' shared Selected event at once, as do the items that Clear drops.
             Assert.Same(pic, iv.GetSelectedObject)
             Assert.Null(Member(beta, "ItemFocusedEvent"))
+            Assert.Equal(0, SelectedSubscriptions(beta))
+            Dim gamma = iv.Item(pic)
             iv.Clear()
+            Assert.Equal(0, SelectedSubscriptions(gamma))
             Assert.Equal({"removed alpha a", "removed beta b", "cleared"}, log)
             Assert.Equal(0, iv.Count)
             Assert.Null(iv.GetSelectedObject)
@@ -117,8 +121,9 @@ Public Class ControlsTests
             Assert.Null(iv.GetSelectedObject)
             iv.SelectItem("y") : iv.Remove("y") : iv.Add("z", img)
             Assert.Null(iv.GetSelectedObject)
+            beta = iv.Item("z")
         End Using
-        ' The form's end releases the items, removed ones too, from the shared Selected event.
+        ' The form's end releases the items still held.
         Assert.Equal(0, SelectedSubscriptions(beta))
     End Sub
 
@@ -173,6 +178,14 @@ Public Class ControlsTests
                 Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(5, 60).ToArgb)
                 Assert.NotEqual(Color.Red.ToArgb, bmp.GetPixel(5, 75).ToArgb)
             End Using
+            ' Clear drops the groups and their items from the shared Selected event at once, and
+            ' a nested group's Clear its items.
+            Dim fig = CType(Member(sub1, "AList"), BVArrayList)(0)
+            sub1.Clear()
+            Assert.Equal(0, SelectedSubscriptions(fig))
+            Dim apple = CType(Member(groups(0), "AList"), BVArrayList)(0)
+            lst.Clear()
+            Assert.Equal(0, SelectedSubscriptions(groups(0)) + SelectedSubscriptions(apple))
         End Using
     End Sub
 
@@ -221,7 +234,9 @@ Public Class ControlsTests
 
             isense.Hide()
             Assert.False(pop.Visible)
+            Dim sine = isense.Items(0)
             isense.Clear()
+            Assert.Equal(0, SelectedSubscriptions(sine))
             Assert.Empty(isense.Items)
             Assert.Equal(0, CType(Member(isense, "Hash"), Hashtable).Count)
         End Using

@@ -276,11 +276,12 @@ Imports CYSANEX.Core
 #Region " Clear "
     Sub Clear()
         Dim i As Int32
-        ' RaiseSendMessage is detached from MessageManager.SendMessage once per item before
-        ' the list is emptied.
+        ' RaiseSendMessage is detached from MessageManager.SendMessage and the item released once
+        ' per item before the list is emptied.
         For i = 0 To AList.Count - 1 'Detach
             With CType(AList.Item(i), ListItemBase)
                 RemoveHandler MessageManager.SendMessage, AddressOf RaiseSendMessage
+                .On_ParentDisposed(Me, EventArgs.Empty)
             End With
         Next i
         AList.Clear()

@@ -145,6 +145,7 @@ Public Class CategorizedList
         For cnt = 0 To intItems.Count - 1
             g = CType(intItems.Item(cnt), ItemGroup)
             g.Clear()
+            g.On_ParentDisposed(Me, EventArgs.Empty)
             RemoveHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
             RemoveHandler g.OnExpand, AddressOf Me.CaptureExpand
             RemoveHandler g.ItemFocused, AddressOf Me.On_GroupFocused

@@ -316,6 +316,7 @@ Imports GraphicsObjects
             Me.ResizePreviewImage()
             Me.UpdatePositions()
             RaiseEvent ItemRemoved(Me, New ItmEventArgs(iitm, o))
+            iitm.On_ParentDisposed(Me, EventArgs.Empty)
             iitm = Nothing
         Else
             MyBase.RaiseSendMessage(Me, New MessageEventArgs("Object don't finded", MessageEventArgs.EMessageType.Information))
@@ -332,13 +333,14 @@ Imports GraphicsObjects
     End Sub
 
     ''' <summary>
-    ''' Unhooks every handler before emptying the collections. ItemsCleared is raised even when the
+    ''' Unhooks every handler and releases each item before emptying the collections. ItemsCleared is raised even when the
     ''' list was already empty.
     ''' </summary>
     Public Sub Clear()
         For i As Integer = 0 To AList.Count - 1
             RemoveHandler AList(i).Selected, AddressOf On_ItemSelected
             RemoveHandler AList(i).ItemFocused, AddressOf On_ItemFocused
+            AList(i).On_ParentDisposed(Me, EventArgs.Empty)
         Next
         Dim o As Object
         ' Nothing is removed inside this loop; the dictionary is cleared only afterwards, since

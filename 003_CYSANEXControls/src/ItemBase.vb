@@ -29,16 +29,16 @@ Public MustInherit Class ItemBase
         intBrushText = New SolidBrush(intForeColor)
         intFont = ParentControl.Font
         ' Every item subscribes to the one shared Seleccionable.Selected event, so a
-        ' double-click on any item reaches all items built with this base. The host's end
-        ' releases it, see On_ParentDisposed.
+        ' double-click on any item reaches all items built with this base. The host's end, or
+        ' the list that drops the item, releases it, see On_ParentDisposed.
         AddHandler Seleccionable.Selected, AddressOf OnSomeSelected
     End Sub
 
     ''' <summary>
-    ''' When the host control is disposed, the item leaves the shared event, which would keep it
-    ''' and its host alive, and frees its pen and brushes.
+    ''' When the host control is disposed, or its list drops the item, the item leaves the shared
+    ''' event, which would keep it and its host alive, and frees its pen and brushes.
     ''' </summary>
-    Protected Sub On_ParentDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles intParentControl.Disposed
+    Protected Friend Sub On_ParentDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles intParentControl.Disposed
         RemoveHandler Seleccionable.Selected, AddressOf OnSomeSelected
         intPen.Dispose()
         intBrush.Dispose()

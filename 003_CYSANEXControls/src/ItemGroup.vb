@@ -168,6 +168,7 @@ Public Class ItemGroup
             itm = CType(AList(i), ListItem)
             RemoveHandler itm.Selected, AddressOf On_SomeSelected
             RemoveHandler itm.ItemFocused, AddressOf On_ItemFocused
+            itm.On_ParentDisposed(Me, EventArgs.Empty)
         Next i
         ' Cleared only after the loop, because the loop reads the items from AList.
         AList.Clear()

@@ -125,6 +125,9 @@ Public Class ListItemGroup
     End Sub
 
     Public Sub Clear()
+        For Each itm As ItemBase In AList
+            itm.On_ParentDisposed(Me, EventArgs.Empty)
+        Next
         AList.Clear()
     End Sub
 
