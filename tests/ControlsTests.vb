@@ -247,6 +247,7 @@ Public Class ControlsTests
         Using dlg As New FunctionDialog
             dlg.Add("sin(", "sin", Nothing)
             dlg.Add("cos(", "cos", Nothing)
+            dlg.Add(New CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer With {.FunctionStringComparer = "tan("}, "tan", Nothing)
             dlg.Show()
             Application.DoEvents()
             dlg.Expresion = "y"
@@ -264,10 +265,16 @@ Public Class ControlsTests
             ' Typing after the trigger selects; a pick then replaces the trigger and the typed text.
             dlg.Expresion = "y+x ."
             dlg.Expresion = "y+x .c"
-            Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
+            Assert.Equal({False, True, False}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
             Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 25))
             Assert.Equal("y+xcos(", dlg.Expresion)
-            Assert.Equal({False, True}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
+            Assert.Equal({False, True, False}, dlg.IntelliSense.Items.Select(Function(i) i.IsSelected))
+            ' A function container's pick writes its name and closes the list.
+            dlg.Expresion = "y+x ." : dlg.Expresion = "y+x .t"
+            Assert.True(dlg.IntelliSense.Visible)
+            Raise(dlg.IntelliSense, "OnMouseDown", Click(30, 45))
+            Assert.Equal("y+xtan(", dlg.Expresion)
+            Assert.False(dlg.IntelliSense.Visible)
 
             dlg.Expresion = "y ."
             Assert.True(dlg.IntelliSense.Visible)

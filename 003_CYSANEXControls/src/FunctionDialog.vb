@@ -79,21 +79,24 @@ Imports System.Windows.Forms
     End Sub
 
     Protected Sub CaptureIntelliSense(ByVal sender As Object, ByVal e As ItmEventArgs) Handles ISense.ItemSelected
-        If TypeOf (e.Obj) Is String Then
+        If TypeOf (e.Obj) Is String OrElse TypeOf e.Obj Is CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer Then
+            ' A function container is written by its FunctionStringComparer, as Editor writes it.
+            Dim pick As String = If(TypeOf e.Obj Is String, CStr(e.Obj), CType(e.Obj, CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer).FunctionStringComparer)
             ' Hidden first, so the TextChanged below does not search the list again.
             ISense.Hide()
             Dim intPos As Short = InStr(txtExpresion.Text, " .", CompareMethod.Text)
             ' The pick replaces the first " ." and the prefix typed after it, the text that
             ' On_TextChange matched: "y .c" and "cos(" give "ycos(".
             If intPos > 0 Then
-                txtExpresion.Text = Microsoft.VisualBasic.Left(txtExpresion.Text, intPos - 1) & CStr(e.Obj)
+                txtExpresion.Text = Microsoft.VisualBasic.Left(txtExpresion.Text, intPos - 1) & pick
             Else
-                txtExpresion.Text &= CStr(e.Obj)
+                txtExpresion.Text &= pick
             End If
             Dim j As Int32 = Len(txtExpresion.Text)
             txtExpresion.SelectionStart = j
         Else
-            ' Only text entries are written; other objects stop a debugger, never a running program.
+            ' Only text entries and function containers are written; other objects stop a debugger,
+            ' never a running program.
             If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         End If
     End Sub
