@@ -244,9 +244,15 @@ Public Class ToolBarTests
             Assert.Equal(1, b5.Location.X)
             b5.Parent = Nothing
             tb.Bands.Add(b3)
+            Dim paints As Integer
             AddHandler tb.Bands.Change, Sub(s, e) changes += 1
+            AddHandler tb.Paint, Sub(s, e) paints += 1
+            Application.DoEvents()
+            paints = 0
             tb.Bands.Clear()
             Assert.True(changes > 0)
+            ' The cleared bar is painted again, without its bands.
+            Assert.True(WaitFor(Function() paints > 0))
             Assert.True(Array.TrueForAll({b1, b3, b4, b5}, Function(b) b.Parent Is Nothing))
         End Using
     End Sub

@@ -223,10 +223,11 @@ Partial Public Class BVToolBar
     End Sub
 
     ''' <summary>
-    ''' Any change to the collection lays out the bands again.
+    ''' Any change to the collection lays out the bands again and repaints the bar.
     ''' </summary>
     Protected Sub OnCollectionChange(ByVal sender As Object, ByVal e As EventArgs) Handles AList.Change
         UpdateBands()
+        Invalidate()
     End Sub
 
     Protected Sub OnButtonClick(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs) Handles AList.ButtonClick
