@@ -182,6 +182,11 @@ Public Class ToolBarTests
             tb.Bands("b2").Buttons.Execute("run")
             Assert.Equal(1, ran)
             Assert.True(run.Pushed)
+            ' Clear lets the delegate go with its button, which can then be added again with one.
+            tb.Bands("b2").Buttons.Clear()
+            tb.Bands("b2").Buttons.Execute("run")
+            Assert.Equal(1, ran)
+            tb.Bands("b2").Buttons.Add(run, New BasicDelegate(Sub() ran += 1))
 
             tb.Dock = DockStyle.Left
             Application.DoEvents()

@@ -71,7 +71,8 @@ Imports CYSANEX.Core
         AddHandler CType(value, BVToolBarBand).ButtonDropDown, AddressOf OnButtonDropDown
     End Sub
 
-    Public Shadows Sub Remove(ByVal band As BVToolBarBand)
+    Public Overrides Sub Remove(ByVal value As Object)
+        Dim band As BVToolBarBand = CType(value, BVToolBarBand)
         MyBase.Remove(band)
         ' Change is raised before the band's handlers are removed.
         OnChange(Me, New EventArgs())
@@ -154,7 +155,8 @@ End Class
         AddHandler Butt.VisibilityChange, AddressOf OnChange
     End Function
 
-    Public Overloads Sub Remove(ByVal Btn As BVToolBarButton)
+    Public Overrides Sub Remove(ByVal value As Object)
+        Dim Btn As BVToolBarButton = CType(value, BVToolBarButton)
         RemoveHandler Btn.VisibilityChange, AddressOf OnChange
         MyBase.Remove(Btn)
         ' Also drops the delegate linked to the button.

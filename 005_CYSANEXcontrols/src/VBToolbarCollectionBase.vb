@@ -107,7 +107,7 @@ Imports System.Collections
         RaiseEvent Change(Me, New System.EventArgs)
     End Sub
     Public Overridable Sub Clear() Implements System.Collections.IList.Clear
-        ' Each item leaves as Remove lets it go.
+        ' Each item leaves as Remove lets it go, a derived collection's Remove included.
         For Each value As Object In Alist.ToArray
             Remove(value)
         Next
