@@ -182,11 +182,6 @@ Public Class ToolBarTests
             tb.Bands("b2").Buttons.Execute("run")
             Assert.Equal(1, ran)
             Assert.True(run.Pushed)
-            ' Clear lets the delegate go with its button, which can then be added again with one.
-            tb.Bands("b2").Buttons.Clear()
-            tb.Bands("b2").Buttons.Execute("run")
-            Assert.Equal(1, ran)
-            tb.Bands("b2").Buttons.Add(run, New BasicDelegate(Sub() ran += 1))
 
             tb.Dock = DockStyle.Left
             Application.DoEvents()
@@ -202,6 +197,11 @@ Public Class ToolBarTests
             ' The bar is not at its parent's corner now; its border is still drawn on it.
             tb.BorderStyle = BorderStyle.Fixed3D
             Assert.NotEqual(Color.White.ToArgb, Snap(tb).GetPixel(tb.Width - 2, 14).ToArgb)
+            ' Clear lets the delegate go with its button, which can then be added again with one.
+            tb.Bands("b2").Buttons.Clear()
+            tb.Bands("b2").Buttons.Execute("run")
+            Assert.Equal(1, ran)
+            tb.Bands("b2").Buttons.Add(run, New BasicDelegate(Sub() ran += 1))
         End Using
     End Sub
 

@@ -333,8 +333,8 @@ Imports GraphicsObjects
     End Sub
 
     ''' <summary>
-    ''' Unhooks every handler and releases each item before emptying the collections. ItemsCleared is raised even when the
-    ''' list was already empty.
+    ''' Unhooks every handler and releases each item before emptying the collections. ItemsCleared
+    ''' is raised even when the list was already empty.
     ''' </summary>
     Public Sub Clear()
         For i As Integer = 0 To AList.Count - 1
