@@ -111,6 +111,8 @@ Public Class ControlsTests
             Assert.Same(pic, iv.GetSelectedObject)
             Assert.Null(Member(beta, "ItemFocusedEvent"))
             Assert.Equal(0, SelectedSubscriptions(beta))
+            Raise(iv, "OnMouseClick", Click(beta.X + 5, beta.Y + 5))
+            Assert.False(beta.IsSelected)
             Dim gamma = iv.Item(pic)
             iv.Clear()
             Assert.Equal(0, SelectedSubscriptions(gamma))

@@ -36,7 +36,8 @@ Public MustInherit Class ItemBase
 
     ''' <summary>
     ''' When the host control is disposed, or its list drops the item, the item leaves the shared
-    ''' event, which would keep it and its host alive, and frees its pen and brushes.
+    ''' event, which would keep it and its host alive, and the host's events, which would keep it
+    ''' while the host lives, and frees its pen and brushes.
     ''' </summary>
     Protected Friend Sub On_ParentDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles intParentControl.Disposed
         RemoveHandler Seleccionable.Selected, AddressOf OnSomeSelected
@@ -44,6 +45,7 @@ Public MustInherit Class ItemBase
         intBrush.Dispose()
         intBrushSelected.Dispose()
         intBrushText.Dispose()
+        intParentControl = Nothing
     End Sub
 
     Public Event Selected(ByVal sender As Object, ByVal e As EventArgs)
