@@ -1,5 +1,5 @@
 ''' <summary>
-''' Tests of 006_CYSANEXCore: messages, namespaces, names, collections, selection, serialization
+''' Tests of CYSANEX.Core: messages, namespaces, names, collections, selection, serialization
 ''' and text wrapping (issue 3, jobs C1 to C7).
 ''' </summary>
 Public Class CoreTests
