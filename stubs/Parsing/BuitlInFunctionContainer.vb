@@ -1,7 +1,7 @@
 ' Stand-in for BuitlInFunctionContainer of the expression parser (CYSANEX.TopLevel.Parsing), which
 ' is not among these files. It holds only what InteliSense and Editor read: the name a function is
 ' matched and written by, and whether it is a property collection (written without a ")").
-' Compiled into the controls library (003_CYSANEXControls/src/CYSANEXControls.vbproj).
+' Compiled into the controls library (CYSANEX.Controls/CYSANEXControls.vbproj).
 Namespace Global.CYSANEX.TopLevel.Parsing
     Public Class BuitlInFunctionContainer
         Public Enum EOperatorType
