@@ -1,5 +1,5 @@
 ''' <summary>
-''' ReportViewer jobs R1-R5 of issue 2: FormMiniBrowser as the program creates it, with reports the
+''' ReportViewer: FormMiniBrowser as the program creates it, with reports the
 ''' tests write to a temp folder.
 ''' </summary>
 Public Class ReportViewerTests
@@ -30,7 +30,7 @@ Public Class ReportViewerTests
 
     ''' <summary>Runs the program (its entry point, My.Application) and closes its window once it shows.</summary>
     <Fact>
-    Public Sub R1_StartOpensWindowAndClosingSavesSettings()
+    Public Sub StartOpensWindowAndClosingSavesSettings()
         Dim program As Reflection.Assembly = GetType(ReportViewer.FormMiniBrowser).Assembly
         Dim settings As Configuration.ApplicationSettingsBase = program.GetType("ReportViewer.My.MySettingsProperty").GetProperty("Settings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
         Dim saved, shown As Boolean
@@ -71,7 +71,7 @@ Public Class ReportViewerTests
     End Sub
 
     <Fact>
-    Public Sub R2_OpenButtonLoadsChosenRdlcAndIgnoresOtherFiles()
+    Public Sub OpenButtonLoadsChosenRdlcAndIgnoresOtherFiles()
         Using f As New ReportViewer.FormMiniBrowser
             f.Show()
             Choose(f, WriteReport("chosen.rdlc"))
@@ -85,7 +85,7 @@ Public Class ReportViewerTests
     End Sub
 
     <Fact>
-    Public Sub R3_LoadFileShowsReport()
+    Public Sub LoadFileShowsReport()
         Using f As New ReportViewer.FormMiniBrowser
             f.Show()
             f.LoadFile(WriteReport("plain.rdlc"))
@@ -94,7 +94,7 @@ Public Class ReportViewerTests
     End Sub
 
     <Fact>
-    Public Sub R4_LoadFileWithTableNamesItsDataSourceDataName()
+    Public Sub LoadFileWithTableNamesItsDataSourceDataName()
         Using f As New ReportViewer.FormMiniBrowser
             f.Show()
             f.LoadFile(WriteReport("data.rdlc"), Table("Table1", 2), "Customers")
@@ -103,7 +103,7 @@ Public Class ReportViewerTests
     End Sub
 
     <Fact>
-    Public Sub R5_EverySubreportGetsTheTableOnceAlsoOnASecondCall()
+    Public Sub EverySubreportGetsTheTableOnceAlsoOnASecondCall()
         Using f As New ReportViewer.FormMiniBrowser
             f.Show()
             Dim expected As String = "Report subs.rdlc" & vbLf & "  Subreport A" & vbLf & "    Data source Orders: 3 rows" & vbLf & "  Subreport B" & vbLf & "    Data source Orders: 3 rows" & vbLf
