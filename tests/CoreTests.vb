@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Tests of CYSANEX.Core: messages, namespaces, names, collections, selection, serialization
-''' and text wrapping (issue 3, jobs C1 to C7).
+''' and text wrapping.
 ''' </summary>
 Public Class CoreTests
 
@@ -44,7 +44,6 @@ Public Class CoreTests
         End Sub
     End Class
 
-    ' C1
     <Fact>
     Public Sub MessageManagerRaisesKeepsLastAndFollowsDebug()
         Dim got As New List(Of String)
@@ -57,7 +56,7 @@ Public Class CoreTests
             Dim sender As New Object
             Assert.True(MessageManager.Send(sender, New MessageEventArgs("one")))
             Assert.True(MessageManager.Send(sender, New MessageEventArgs("two", MessageEventArgs.EMessageType.Excepcion)))
-            Assert.True(MessageManager.Send("CoreTests.C1", New MessageEventArgs("three", MessageEventArgs.EMessageType.Warning)))
+            Assert.True(MessageManager.Send("CoreTests.Messages", New MessageEventArgs("three", MessageEventArgs.EMessageType.Warning)))
             Assert.Equal(New String() {"msg one", "exc two", "msg three"}, got)
             Assert.Equal("two", MessageManager.Message(sender).Message)
             Assert.Equal("No message", MessageManager.Message(New Object).Message)
@@ -65,7 +64,7 @@ Public Class CoreTests
             Dim senders As New ArrayList(MessageManager.LastSenders)
             Dim messages As New ArrayList(MessageManager.LastMessages)
             Assert.Equal(senders.Count - 2, senders.IndexOf(sender))
-            Assert.Equal("CoreTests.C1", senders(senders.Count - 1))
+            Assert.Equal("CoreTests.Messages", senders(senders.Count - 1))
             Assert.Equal("three", messages(messages.Count - 1).Message)
 
             MessageManager.Debug = MessageManager.DebugMode.Errors
@@ -80,10 +79,9 @@ Public Class CoreTests
         End Try
     End Sub
 
-    ' C2
     <Fact>
     Public Sub NameSpaceManagerAddsFindsAndRemovesOnlyEmptyNameSpaces()
-        Dim ns As String = "CoreTests.C2"
+        Dim ns As String = "CoreTests.NameSpaces"
         Dim c As NSMemberContainer = NameSpaceManager.Add(ns)
         Assert.Same(c, NameSpaceManager.Add(ns))
         Assert.Same(c, NameSpaceManager.GetNameSpace(ns))
@@ -113,25 +111,24 @@ Public Class CoreTests
         Assert.Null(NameSpaceManager.Item(ns))
     End Sub
 
-    ' C3
     <Fact>
     Public Sub SpaceableNamesAreUniqueAndMoveBetweenNameSpaces()
-        Dim a As New Member("CoreTests.C3a", "x"), b As New Member("CoreTests.C3a", "y")
-        Assert.Equal("CoreTests.C3a.x", a.Space.FullName)
+        Dim a As New Member("CoreTests.SpaceA", "x"), b As New Member("CoreTests.SpaceA", "y")
+        Assert.Equal("CoreTests.SpaceA.x", a.Space.FullName)
         Assert.Same(a, a.Space.Parent)
         a.Name = "y"
         Assert.Equal("x", a.Name)
         Assert.Equal(MessageEventArgs.EMessageType.Warning, MessageManager.Message(a.Space).MessageType)
 
-        b.Space.NameSpace = "CoreTests.C3b"
-        Assert.Equal("CoreTests.C3a", b.Space.NameSpace)
-        Dim target As NSMemberContainer = NameSpaceManager.Add("CoreTests.C3b")
-        b.Space.NameSpace = "CoreTests.C3b"
-        Assert.Equal("CoreTests.C3b.y", b.Space.FullName)
+        b.Space.NameSpace = "CoreTests.SpaceB"
+        Assert.Equal("CoreTests.SpaceA", b.Space.NameSpace)
+        Dim target As NSMemberContainer = NameSpaceManager.Add("CoreTests.SpaceB")
+        b.Space.NameSpace = "CoreTests.SpaceB"
+        Assert.Equal("CoreTests.SpaceB.y", b.Space.FullName)
         Assert.True(target.Contains(b))
         Assert.False(a.Space.MembersContainer.Contains(b))
-        Dim c As New Member("CoreTests.C3a", "y")
-        c.Space.NameSpace = "CoreTests.C3b"
+        Dim c As New Member("CoreTests.SpaceA", "y")
+        c.Space.NameSpace = "CoreTests.SpaceB"
         Assert.True(c.Space.MembersContainer.Contains(c))
 
         Assert.Equal("x", a.Space.Description)
@@ -141,7 +138,6 @@ Public Class CoreTests
         Assert.Equal("long", a.Space.Description)
     End Sub
 
-    ' C4
     <Fact>
     Public Sub BVCollectionBaseListOperationsRaiseChange()
         Dim c As New Items, changes As Integer
@@ -174,7 +170,6 @@ Public Class CoreTests
         Assert.Equal(6, changes)
     End Sub
 
-    ' C5
     <Fact>
     Public Sub SeleccionableCountsInstancesAndSelections()
         Dim n As Integer = Seleccionable.Count, sel As Integer = Seleccionable.SelectedCount
@@ -190,7 +185,6 @@ Public Class CoreTests
         Assert.Equal(sel, Seleccionable.SelectedCount)
     End Sub
 
-    ' C6
     <Fact>
     Public Sub SerializableBlockReadsBackItsOwnAndExactBytes()
         Dim b As New Block With {.Text = "abc", .Value = 2.5}
@@ -217,7 +211,7 @@ Public Class CoreTests
         Return False
     End Function
 
-    ' C7: line k of the text is drawn from y = Bounds.Y + k * lh.
+    ' Line k of the text is drawn from y = Bounds.Y + k * lh.
     <Fact>
     Public Sub TextArrayWrapperDrawsEveryLineInItsWidth()
         Using bmp As New Bitmap(200, 120), G As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 10)
