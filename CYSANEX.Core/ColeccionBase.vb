@@ -243,7 +243,6 @@ Public Class NameSpaceManager
     '''  para transferir los miembros de un namespace a otro
     ''' antes de ser removido</remarks>
     Public Shared Function Remove(ByVal [NameSpace] As String) As Boolean
-        Dim b As Boolean = False
         If Htbl.ContainsKey([NameSpace]) Then
             If Htbl([NameSpace]).Count = 0 Then
                 Htbl([NameSpace]).Dispose()
@@ -259,7 +258,7 @@ Public Class NameSpaceManager
                     New MessageEventArgs("NameSpace " & [NameSpace] & " dosn't exist", _
                     MessageEventArgs.EMessageType.Error))
         End If
-        Return b
+        Return False
     End Function
     ''' <summary>
     ''' Agrega el objeto al Namespace correspondiente, si no 
@@ -418,7 +417,7 @@ Public Class NSMemberContainer
     <System.ComponentModel.Browsable(False)> _
     Public ReadOnly Property Members() As Object()
         Get
-            Return CType(ArrMembers.ToArray, INameable())
+            Return ArrMembers.ToArray
         End Get
     End Property
     Public Function Add(ByVal o As INameable) As Boolean

@@ -25,15 +25,13 @@ Public MustInherit Class SerializableBlock
                                             ByVal context As System.Runtime.Serialization.StreamingContext) _
                                             Implements System.Runtime.Serialization.ISerializable.GetObjectData
     Public Shared Function Serialize(ByVal SerializableObject As Object) As Byte()
-        Dim B() As Byte
         Dim bf As New BinaryFormatter
         Dim ms As New MemoryStream
 
         bf.AssemblyFormat = Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
         bf.TypeFormat = Runtime.Serialization.Formatters.FormatterTypeStyle.TypesWhenNeeded
         bf.Serialize(ms, SerializableObject)
-        B = ms.GetBuffer
-        Return B
+        Return ms.GetBuffer
     End Function
     Public Shared Function Serialize(ByVal SerBlock As SerializableBlock) As Byte()
         Return SerializableBlock.Serialize(CType(SerBlock, Object))
@@ -41,12 +39,10 @@ Public MustInherit Class SerializableBlock
     Public Shared Function DeSerialize(ByVal B() As Byte) As SerializableBlock
         Dim bf As New BinaryFormatter
         Dim mm As New MemoryStream(B, 0, B.Length)
-        Dim scb As SerializableBlock
 
         bf.AssemblyFormat = Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
         bf.TypeFormat = Runtime.Serialization.Formatters.FormatterTypeStyle.TypesWhenNeeded
-        scb = CType(bf.Deserialize(mm), SerializableBlock)
-        Return scb
+        Return CType(bf.Deserialize(mm), SerializableBlock)
     End Function
     Sub New()
 
