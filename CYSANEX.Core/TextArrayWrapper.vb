@@ -81,7 +81,7 @@ Public Class TextArrayWrapper
 	End Property
 	ReadOnly Property WrappedTextHeight() As Single
 		Get
-			Dim l, c1 As Single, i As Integer, b As Integer, e As Integer
+			Dim l, h As Single, i As Integer, b As Integer, e As Integer
 
 			'If existe un retorno de carro en cuyo caso el textarraywrapper
 			'solo revisara la primera linia para sacar un valor aproximado
@@ -100,31 +100,31 @@ Public Class TextArrayWrapper
 			End If
 
 			If InStr(intText, vbNewLine, CompareMethod.Text) > 0 Then
-				c1 = intBounds.Y + intLenghtA(0).Height
+				h = intBounds.Y + intLenghtA(0).Height
 				l = intLenghtA(0).Width
 				For i = 1 To intTextA.GetUpperBound(0)
 					b = InStrReturnChar(intTextA(i), e)
 					If b > 0 Then
 						l = 0
-						c1 += intLenghtA(i).Height + 2
+						h += intLenghtA(i).Height + 2
 					ElseIf l + intLenghtA(i).Width > intBounds.Width - 20 Then
 						l = 0
-						c1 += intLenghtA(i).Height + 2
+						h += intLenghtA(i).Height + 2
 					End If
 					l += intLenghtA(i).Width
 				Next
 			Else
-				c1 = intBounds.Y + intLenghtA(0).Height
+				h = intBounds.Y + intLenghtA(0).Height
 				l = intLenghtA(0).Width
 				For i = 1 To intTextA.GetUpperBound(0)
 					If (l + intLenghtA(i).Width) > intBounds.Width - 20 Then
 						l = 0
-						c1 += intLenghtA(i).Height + 2
+						h += intLenghtA(i).Height + 2
 					End If
 					l += intLenghtA(i).Width
 				Next
 			End If
-			Return c1
+			Return h
 		End Get
 	End Property
 #End Region
@@ -239,16 +239,16 @@ Public Class TextArrayWrapper
 		If intText = "" Then
 			Return
 		End If
-		Dim ARR As String(), aux2 As TextArrayWrapper, ml As Single, i As Integer, j As Integer, lngh As Integer, all As String, mt As Single
+		Dim ARR As String(), phrase As TextArrayWrapper, ml As Single, i As Integer, j As Integer, lngh As Integer, all As String, mt As Single
 
 		ARR = WrappPhrase()
 		ml = G.MeasureString(" ", Font).Height
 		mt = intBounds.Y   'Mt varible Lenght temporal
 		For i = 0 To ARR.GetUpperBound(0)
 			If ARR(i) = "" Then mt += ml + 2 : Continue For
-			aux2 = WrappText(ARR(i), G, Font)
-			intTextA = aux2.TextArray
-			intLenghtA = aux2.LenghtArray
+			phrase = WrappText(ARR(i), G, Font)
+			intTextA = phrase.TextArray
+			intLenghtA = phrase.LenghtArray
 			all = intTextA(0)
 			lngh = CInt(intLenghtA(0).Width)
 			For j = 1 To intTextA.GetUpperBound(0)
