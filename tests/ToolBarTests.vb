@@ -1,6 +1,7 @@
 ''' <summary>
-''' The 005 controls and BVButton hosted on a shown form. The user is played by calling the
-''' controls' protected On* handlers, as WinForms does for the mouse and paint messages.
+''' The control library's toolbar, scroll bars, tooltip and smaller controls, and BVButton, hosted
+''' on a shown form. The user is played by calling the controls' protected On* handlers, as
+''' WinForms does for the mouse and paint messages.
 ''' </summary>
 Public Class ToolBarTests
 
@@ -66,7 +67,7 @@ Public Class ToolBarTests
     End Function
 
     ''' <summary>
-    ''' The example of issue 4 on a shown form: band b1 with a push button, a separator, a toggle
+    ''' A toolbar on a shown form: band b1 with a push button, a separator, a toggle
     ''' and a drop-down button, band b2 with a push button.
     ''' </summary>
     Private Shared Function ShowBar(ByVal frm As Form) As BVToolBar
@@ -88,7 +89,7 @@ Public Class ToolBarTests
     End Function
 
     <Fact>
-    Public Sub K1_BandsAndButtonsLieEndToEnd()
+    Public Sub BandsAndButtonsLieEndToEnd()
         Using frm As New Form
             Dim tb = ShowBar(frm)
             Dim b1 = tb.Bands("b1")
@@ -101,7 +102,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K2_PressClicksTogglesAndOpensTheDropDownMenu()
+    Public Sub PressClicksTogglesAndOpensTheDropDownMenu()
         Using frm As New Form
             Dim tb = ShowBar(frm)
             Dim b1 = tb.Bands("b1")
@@ -126,7 +127,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K3_HoverFrameDelayedTooltipAndHiddenOrDisabledParts()
+    Public Sub HoverFrameDelayedTooltipAndHiddenOrDisabledParts()
         Using frm As New Form
             Dim tb = ShowBar(frm)
             Dim b1 = tb.Bands("b1"), b2 = tb.Bands("b2")
@@ -168,7 +169,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K3_DocksImagesNamesDelegatesAndBorder()
+    Public Sub DocksImagesNamesDelegatesAndBorder()
         Using frm As New Form
             Dim tb = ShowBar(frm)
             Dim other = tb.Bands("b2").Buttons("other")
@@ -206,7 +207,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K3_BandsAndButtonsPlacedAnyWayBelongToTheirToolbar()
+    Public Sub BandsAndButtonsPlacedAnyWayBelongToTheirToolbar()
         Using frm As New Form
             Dim tb = ShowBar(frm)
             Dim b1 = tb.Bands("b1"), push = b1.Buttons("push")
@@ -263,7 +264,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K4_ScrollBarsStepDragWheelAndReportScroll()
+    Public Sub ScrollBarsStepDragWheelAndReportScroll()
         Using frm As New Form
             Dim hsb As New CYSANEX.Controls.HScrollBar, vsb As New CYSANEX.Controls.VScrollBar With {.Left = 200, .Minimum = 10, .Maximum = 60, .SmallChange = 7}
             frm.Controls.AddRange(New Control() {hsb, vsb})
@@ -313,7 +314,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K5_ToolTipShowsAtItsAnchorHidesAndSizesToItsText()
+    Public Sub ToolTipShowsAtItsAnchorHidesAndSizesToItsText()
         Using frm As New Form
             Dim anchor As New Button With {.Location = New Point(50, 60)}
             frm.Controls.Add(anchor)
@@ -356,7 +357,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K6_PopUpFormHostsAControlAtTheScreenPoint()
+    Public Sub PopUpFormHostsAControlAtTheScreenPoint()
         Using pop As New PopUpForm With {.Location = New Point(200, 150), .ClientSize = New Size(80, 40)}
             Dim lbl As New Label With {.Text = "hosted", .Dock = DockStyle.Fill}
             pop.Controls.Add(lbl)
@@ -367,7 +368,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K7_VisorCtlRepaintsOnResize()
+    Public Sub VisorCtlRepaintsOnResize()
         Using frm As New Form
             Dim v As New VisorCtl, paints As Integer
             AddHandler v.Paint, Sub(s, e) paints += 1
@@ -383,7 +384,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K8_WordItemBaseKeepsNamedItemsAndReportsEachChange()
+    Public Sub WordItemBaseKeepsNamedItemsAndReportsEachChange()
         Dim w As New WordItemBase("colors"), changes As Integer
         AddHandler w.Changed, Sub(s, e) changes += 1
         w.Add("red", Color.Red)
@@ -400,7 +401,7 @@ Public Class ToolBarTests
     End Sub
 
     <Fact>
-    Public Sub K9_BVButtonDrawsEachGlyphItsImageAndThePushedLook()
+    Public Sub BVButtonDrawsEachGlyphItsImageAndThePushedLook()
         Using frm As New Form
             Dim btn As New BVButton With {.Size = New Size(20, 20)}
             frm.Controls.Add(btn)
