@@ -96,7 +96,7 @@ Partial Public Class HScrollBar
         End If
     End Sub
 
-    Private Sub btnDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRight.Click
+    Private Sub btnRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRight.Click
         SmallIncrement()
         SetMidButtonLocation()
     End Sub
