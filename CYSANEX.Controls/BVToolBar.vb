@@ -45,9 +45,9 @@ Partial Public Class BVToolBar
                  ControlStyles.UserPaint, True)
         BackColor = Color.White
         intBrush = New SolidBrush(BackColor)
-        Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or _
+        Anchor = System.Windows.Forms.AnchorStyles.Top Or _
                        System.Windows.Forms.AnchorStyles.Left Or _
-                       System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+                       System.Windows.Forms.AnchorStyles.Right
         ' The base Dock is set directly, so the overriding setter's anchor, resize and layout
         ' steps do not run here.
         MyBase.Dock = DockStyle.Top
@@ -139,21 +139,21 @@ Partial Public Class BVToolBar
             If MyBase.Dock <> Value Then
                 If Value <> DockStyle.Fill And Value <> DockStyle.None Then
                     If Value = DockStyle.Top Then
-                        Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or _
+                        Anchor = System.Windows.Forms.AnchorStyles.Top Or _
                                        System.Windows.Forms.AnchorStyles.Left Or _
-                                       System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+                                       System.Windows.Forms.AnchorStyles.Right
                     ElseIf Value = DockStyle.Left Then
-                        Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or _
+                        Anchor = System.Windows.Forms.AnchorStyles.Top Or _
                                        System.Windows.Forms.AnchorStyles.Bottom Or _
-                                       System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
+                                       System.Windows.Forms.AnchorStyles.Left
                     ElseIf Value = DockStyle.Right Then
-                        Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or _
+                        Anchor = System.Windows.Forms.AnchorStyles.Top Or _
                                        System.Windows.Forms.AnchorStyles.Bottom Or _
-                                       System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+                                       System.Windows.Forms.AnchorStyles.Right
                     ElseIf Value = DockStyle.Bottom Then
-                        Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or _
+                        Anchor = System.Windows.Forms.AnchorStyles.Bottom Or _
                                        System.Windows.Forms.AnchorStyles.Left Or _
-                                       System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+                                       System.Windows.Forms.AnchorStyles.Right
                     End If
                     MyBase.Dock = Value
                     OnResize(New EventArgs)
