@@ -1,6 +1,6 @@
 ''' <summary>
-''' The 003 controls hosted on a shown form and used as a user would: the protected On* handlers
-''' stand in for the mouse and keyboard.
+''' The control library's lists, dialogs and input controls hosted on a shown form and used as a
+''' user would: the protected On* handlers stand in for the mouse and keyboard.
 ''' </summary>
 Public Class ControlsTests
 
