@@ -468,8 +468,8 @@ End Class
     ''' </summary>
     Protected Overridable Sub Initialize(ByVal ParentControl As BVItmListBase, ByVal Description As String)
         intName = Description
-        b = New Rectangle(0, 0, ParentControl.Width, ParentControl.DefaultItemSize.Height)
-        intDefaultIcoSize = New Size(b.Height, b.Height)
+        intRectangle = New Rectangle(0, 0, ParentControl.Width, ParentControl.DefaultItemSize.Height)
+        intDefaultIcoSize = New Size(intRectangle.Height, intRectangle.Height)
     End Sub
 
     Public Overloads Property ParentGroup() As ItemGroup
@@ -483,7 +483,7 @@ End Class
 
     Public Overrides ReadOnly Property Height() As Int32
         Get
-            Return b.Height
+            Return intRectangle.Height
         End Get
     End Property
 
@@ -508,11 +508,11 @@ End Class
     End Property
 
     Protected Overridable Overloads Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs, ByVal left As Int32)
-        Dim rect As Rectangle = b
+        Dim rect As Rectangle = intRectangle
         Dim s As SizeF = p.Graphics.MeasureString(text, intFont)
         ' The text is centred vertically. For example, Y=20, height 16 and text height 13 give
         ' 20+8-6.5 = 21.5.
-        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + left, CSng(b.Y + 0.5 * b.Height - 0.5 * s.Height))
+        p.Graphics.DrawString(text, intFont, intBrushText, intRectangle.Left + left, CSng(intRectangle.Y + 0.5 * intRectangle.Height - 0.5 * s.Height))
         p.Graphics.DrawRectangle(intPen, rect)
     End Sub
 
@@ -524,13 +524,13 @@ End Class
     Public Overrides Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs)
         ' The highlight follows mouse hover, not IsSelected.
         If intMouseIsOver Then
-            p.Graphics.FillRectangle(intBrushSelected, b)
+            p.Graphics.FillRectangle(intBrushSelected, intRectangle)
         End If
 
         If intImg Is Nothing Then
             DrawText(intName, p, 2)
         Else
-            DrawImage(intImg, p, New Point(2, b.Y))
+            DrawImage(intImg, p, New Point(2, intRectangle.Y))
             DrawText(intName, p, intDefaultIcoSize.Width + 2)
         End If
     End Sub
@@ -556,7 +556,7 @@ End Class
     ''' The control repaints only when the hover state changes, not on every mouse move.
     ''' </summary>
     Protected Sub On_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intParentControl.MouseMove
-        If b.Contains(e.X, e.Y) Then
+        If intRectangle.Contains(e.X, e.Y) Then
             If Not intMouseIsOver Then
                 intMouseIsOver = True
                 intParentControl.Refresh()

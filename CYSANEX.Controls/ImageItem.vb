@@ -17,7 +17,7 @@
 		MyBase.New(ParentCtl)
 		obj = objPtr
 		img = newImage
-		b = BorderRect
+		intRectangle = BorderRect
 		intAllowDeletions = False
 		' Redraw scales the image to this size, not to BordersRectangle.
 		intThumbSize = ParentCtl.DefaultThumbSize
@@ -48,10 +48,10 @@
 
 	Public Property BordersRectangle() As Rectangle
 		Get
-			Return b
+			Return intRectangle
 		End Get
 		Set(ByVal Value As Rectangle)
-			b = Value
+			intRectangle = Value
 		End Set
 	End Property
 
@@ -117,11 +117,11 @@
 		Get
 			If Not intDescription Is Nothing Then
 				' The 2 px gap matches the caption offset used in Redraw.
-				Return b.Height + 2 + MessureString(intDescription).Height
+				Return intRectangle.Height + 2 + MessureString(intDescription).Height
 			ElseIf TypeOf obj Is CYSANEX.Core.INameable Then
-				Return b.Height + 2 + MessureString(CType(obj, CYSANEX.Core.INameable).Name).Height
+				Return intRectangle.Height + 2 + MessureString(CType(obj, CYSANEX.Core.INameable).Name).Height
 			Else
-				Return b.Height
+				Return intRectangle.Height
 			End If
 		End Get
 	End Property

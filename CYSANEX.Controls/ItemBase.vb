@@ -13,7 +13,7 @@ Public MustInherit Class ItemBase
     Protected intBackColor As Color
     Protected intForeColor As Color
     Protected WithEvents intParentControl As Control
-    Protected b As Rectangle
+    Protected intRectangle As Rectangle
     Protected intSelectObj As Seleccionable
     Public MustOverride Sub Redraw(ByVal sender As Object, ByVal p As System.Windows.Forms.PaintEventArgs) Implements CYSANEX.Core.IGraphics.Redraw
     Sub New(ByVal ParentControl As Control)
@@ -53,46 +53,46 @@ Public MustInherit Class ItemBase
 
     Public Overridable ReadOnly Property Height() As Integer
         Get
-            Return b.Height
+            Return intRectangle.Height
         End Get
     End Property
     Public Overridable ReadOnly Property Width() As Integer
         Get
 
-            Return b.Width
+            Return intRectangle.Width
         End Get
     End Property
     Public Overridable Property Rectangle() As Rectangle
         Get
-            Return b
+            Return intRectangle
         End Get
         Set(ByVal Value As Rectangle)
-            b = Value
+            intRectangle = Value
         End Set
     End Property
     Public Overridable Property Location() As Point
         Get
-            Return b.Location
+            Return intRectangle.Location
         End Get
         Set(ByVal Value As Point)
-            ' b is a structure field, so this changes the stored rectangle rather than a copy.
-            b.Location = Value
+            ' intRectangle is a structure field, so this changes the stored rectangle rather than a copy.
+            intRectangle.Location = Value
         End Set
     End Property
     Public Overridable Property Y() As Integer
         Get
-            Return b.Y
+            Return intRectangle.Y
         End Get
         Set(ByVal Value As Integer)
-            b.Y = Value
+            intRectangle.Y = Value
         End Set
     End Property
     Public Overridable Property X() As Integer
         Get
-            Return b.X
+            Return intRectangle.X
         End Get
         Set(ByVal Value As Integer)
-            b.X = Value
+            intRectangle.X = Value
         End Set
     End Property
 
@@ -111,7 +111,7 @@ Public MustInherit Class ItemBase
     End Sub
 
     Public Overridable Function Contains(ByVal x As Integer, ByVal y As Integer) As Boolean
-        Return b.Contains(x, y)
+        Return intRectangle.Contains(x, y)
     End Function
     Protected Sub RaiseSendMessage(ByVal sender As Object, ByVal e As MessageEventArgs)
         MessageManager.Send(sender, e)
@@ -128,7 +128,7 @@ Public MustInherit Class ItemBase
     ''' most the items under the point become selected.
     ''' </summary>
     Protected Overridable Sub On_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intParentControl.MouseClick
-        If b.Contains(e.X, e.Y) Then
+        If intRectangle.Contains(e.X, e.Y) Then
             'puede ser el caso que el objeto no hubiese estado activo
             If Not intSelectObj.IsSelected Then
                 intSelectObj.IsSelected = True
@@ -140,7 +140,7 @@ Public MustInherit Class ItemBase
         End If
     End Sub
     Protected Overridable Sub On_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intParentControl.MouseDoubleClick
-        If b.Contains(e.X, e.Y) Then
+        If intRectangle.Contains(e.X, e.Y) Then
             ' The shared event goes out first, so every other item clears its selection before
             ' this item's own Selected event fires; OnSomeSelected skips the sender, so this
             ' item keeps its state.

@@ -37,7 +37,7 @@ Partial Public Class ListItem
     ''' </summary>
     Protected Overridable Sub Initialize(ByVal ParentControl As CategorizedList, ByVal Description As String)
         intName = Description
-        b = New Rectangle(ParentControl.DefaultRowHeight, 0, ParentControl.DataWidth - ParentControl.DefaultRowHeight, ParentControl.DefaultRowHeight)
+        intRectangle = New Rectangle(ParentControl.DefaultRowHeight, 0, ParentControl.DataWidth - ParentControl.DefaultRowHeight, ParentControl.DefaultRowHeight)
     End Sub
 
     Public Property ParentGroup() As ItemGroup
@@ -54,16 +54,16 @@ Partial Public Class ListItem
     ''' </summary>
     Public Overrides ReadOnly Property Height() As Integer
         Get
-            Return b.Height
+            Return intRectangle.Height
         End Get
     End Property
 
     Protected Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs)
-        Dim R As Rectangle = b
+        Dim R As Rectangle = intRectangle
         Dim StringSize As SizeF = p.Graphics.MeasureString(text, intFont)
         ' Centres the text vertically. A 20 px row with 14 px text draws at the top + 10 - 7 =
         ' top + 3.
-        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + 1, b.Y + 0.5 * b.Height - 0.5 * StringSize.Height)
+        p.Graphics.DrawString(text, intFont, intBrushText, intRectangle.Left + 1, intRectangle.Y + 0.5 * intRectangle.Height - 0.5 * StringSize.Height)
         p.Graphics.DrawRectangle(intPen, R)
     End Sub
 
