@@ -225,8 +225,8 @@ Public Class BVButton
 
 
     Public Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs) Implements IGraphicsBase.Redraw
-        Dim tmpI As Integer
-        Dim tmpP As Point
+        Dim equivalence As Integer
+        Dim origin As Point
         Me.intbrush.Color = Me.BackColor
 
         ' When another control forwards its Paint here, drawing happens at this button's Location
@@ -240,7 +240,7 @@ Public Class BVButton
                 P.Graphics.FillRectangle(Me.intbrush, Me.Location.X, Me.Location.Y, Me.Width, Me.Height)
 
                 'dibujamos el botón
-                Me.RetrieveEquivalence(Me.intStyle, tmpI)
+                Me.RetrieveEquivalence(Me.intStyle, equivalence)
                 Me.Draw(P.Graphics, Me.Location, Me.intStyle, Me.intBtnState)
             End If
 
@@ -249,9 +249,9 @@ Public Class BVButton
             If Not Me.intIcon Is Nothing Then
                 P.Graphics.DrawImage(Me.intIcon, 0, 0)
             Else
-                tmpP = New Point(0, 0)
+                origin = New Point(0, 0)
                 P.Graphics.FillRectangle(Me.intbrush, 0, 0, Me.Width, Me.Height)
-                Me.Draw(P.Graphics, tmpP, Me.intStyle, Me.intBtnState)
+                Me.Draw(P.Graphics, origin, Me.intStyle, Me.intBtnState)
             End If
 
         End If

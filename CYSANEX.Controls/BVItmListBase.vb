@@ -134,7 +134,7 @@ Public Class BVItmListBase
     'obtiene el valor inicial de la posición 
     Protected Overridable ReadOnly Property GetInitialItemYPosition(ByVal index As Integer) As Integer
         Get
-            Dim intNColectorTmp As Integer
+            Dim total As Integer
 
             ' An empty list gives 0. Otherwise index may run from 0 to Count, and Count gives the
             ' total height, the Y just below the last item. Heights 20, 30 and 25 give 50 for
@@ -142,13 +142,13 @@ Public Class BVItmListBase
             If Me.intItems.Count = 0 Then
                 GetInitialItemYPosition = 0
             ElseIf (index <= Me.intItems.Count And index >= 0) Then
-                intNColectorTmp = 0
+                total = 0
 
                 For Ix As Integer = 0 To index - 1
-                    intNColectorTmp += CType(Me.intItems.Item(Ix), ItemBase).Height
+                    total += CType(Me.intItems.Item(Ix), ItemBase).Height
                 Next Ix
 
-                GetInitialItemYPosition = intNColectorTmp
+                GetInitialItemYPosition = total
             Else : Debugger.Break()
             End If
         End Get
@@ -160,12 +160,12 @@ Public Class BVItmListBase
     ''' </summary>
     Protected Overridable ReadOnly Property GetTotalItemHeight() As Integer
         Get
-            Dim [iN] As Integer = 0
+            Dim total As Integer = 0
 
             For I As Integer = 0 To Me.intItems.Count - 1
-                [iN] += CType(Me.intItems.Item(I), ItemBase).Height
+                total += CType(Me.intItems.Item(I), ItemBase).Height
             Next I
-            Return [iN]
+            Return total
         End Get
     End Property
 

@@ -56,9 +56,9 @@
 	End Sub
 
 	''' <summary>
-	''' Despite its name, this runs on every activation, returning focus to the text box.
+	''' Runs on every activation, returning focus to the text box.
 	''' </summary>
-	Private Sub Dialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+	Private Sub Dialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
 		txtExpresion.Focus()
 	End Sub
 End Class

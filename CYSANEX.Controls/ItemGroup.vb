@@ -87,14 +87,14 @@ Public Class ItemGroup
     ''' </summary>
     Public Overrides ReadOnly Property Height() As Integer
         Get
-            Dim TopBorder As Integer
+            Dim total As Integer
             Dim i As Integer
             If intExpanded Then
-                TopBorder = intRect.TopBorder
+                total = intRect.TopBorder
                 For i = 0 To AList.Count - 1
-                    TopBorder += CType(AList(i), ItemBase).Height
+                    total += CType(AList(i), ItemBase).Height
                 Next i
-                intRect.Height = TopBorder + 2
+                intRect.Height = total + 2
                 Return intRect.Height
             Else
                 Return intRect.TopBorder + 1
