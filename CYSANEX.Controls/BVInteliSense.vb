@@ -107,21 +107,19 @@ Imports CYSANEX.Core
 
     Friend ReadOnly Property DataRectangle() As Rectangle
         Get
-            Dim rect As New Rectangle(1, _
+            Return New Rectangle(1, _
                           Me.TopBorder, _
                             Me.DataWidth - 2, _
                              Me.Height - Me.TopBorder)
-            Return rect
         End Get
     End Property
 
     Friend ReadOnly Property ScreenRectangle() As Rectangle
         Get
-            Dim rect As New Rectangle(0, _
+            Return New Rectangle(0, _
                           0, _
                             Me.Width, _
                              Me.Height)
-            Return rect
         End Get
     End Property
 
@@ -508,12 +506,11 @@ End Class
     End Property
 
     Protected Overridable Overloads Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs, ByVal left As Int32)
-        Dim rect As Rectangle = intRectangle
         Dim s As SizeF = p.Graphics.MeasureString(text, intFont)
         ' The text is centred vertically. For example, Y=20, height 16 and text height 13 give
         ' 20+8-6.5 = 21.5.
         p.Graphics.DrawString(text, intFont, intBrushText, intRectangle.Left + left, CSng(intRectangle.Y + 0.5 * intRectangle.Height - 0.5 * s.Height))
-        p.Graphics.DrawRectangle(intPen, rect)
+        p.Graphics.DrawRectangle(intPen, intRectangle)
     End Sub
 
     Protected Overridable Overloads Sub DrawImage(ByVal img As Image, ByVal p As PaintEventArgs, ByVal Loc As Point)

@@ -79,8 +79,7 @@ Partial Public Class Editor
             Else
                 txtEditor.Text &= CStr(e.Obj)
             End If
-            Dim j As Int32 = Len(txtEditor.Text)
-            txtEditor.SelectionStart = j
+            txtEditor.SelectionStart = Len(txtEditor.Text)
             InteliSense1.Hide()
         ElseIf TypeOf e.Obj Is CYSANEX.TopLevel.Parsing.BuitlInFunctionContainer Then
             ' Property collections are appended bare. Every other container also gets a

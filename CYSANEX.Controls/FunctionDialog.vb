@@ -92,8 +92,7 @@ Imports System.Windows.Forms
             Else
                 txtExpresion.Text &= pick
             End If
-            Dim j As Int32 = Len(txtExpresion.Text)
-            txtExpresion.SelectionStart = j
+            txtExpresion.SelectionStart = Len(txtExpresion.Text)
         Else
             ' Only text entries and function containers are written; other objects stop a debugger,
             ' never a running program.

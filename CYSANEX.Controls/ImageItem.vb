@@ -132,7 +132,7 @@
 	''' </summary>
 	Protected Function MessureString(ByVal str As String) As SizeF
 		Try
-			Dim g As Graphics = CType(intParentControl, Control).CreateGraphics()
+			Dim g As Graphics = intParentControl.CreateGraphics()
 			MessureString = g.MeasureString(str, intFont)
 			g.Dispose()
 		Catch ex As Exception

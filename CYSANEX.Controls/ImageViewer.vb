@@ -295,7 +295,7 @@ Imports GraphicsObjects
 
     Public Sub Remove(ByVal o As Object)
         If HTbl.ContainsKey(o) Then
-            If TypeOf (o) Is IImageChange Then RemoveHandler CType(CType(o, IImageChange), IDataChangeEvent).DataChanged, AddressOf On_ImageChange
+            If TypeOf (o) Is IImageChange Then RemoveHandler CType(o, IImageChange).DataChanged, AddressOf On_ImageChange
             iitm = HTbl.Item(o)
 
             RemoveHandler iitm.Selected, AddressOf On_ItemSelected
@@ -347,7 +347,7 @@ Imports GraphicsObjects
         ' changing it during For Each would throw.
         For Each o In HTbl.Keys
             If TypeOf (o) Is IImageChange Then
-                RemoveHandler CType(CType(o, IImageChange), IDataChangeEvent).DataChanged, AddressOf On_ImageChange
+                RemoveHandler CType(o, IImageChange).DataChanged, AddressOf On_ImageChange
             End If
         Next
         AList.Clear()

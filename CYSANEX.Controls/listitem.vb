@@ -59,12 +59,11 @@ Partial Public Class ListItem
     End Property
 
     Protected Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs)
-        Dim R As Rectangle = intRectangle
         Dim StringSize As SizeF = p.Graphics.MeasureString(text, intFont)
         ' Centres the text vertically. A 20 px row with 14 px text draws at the top + 10 - 7 =
         ' top + 3.
         p.Graphics.DrawString(text, intFont, intBrushText, intRectangle.Left + 1, intRectangle.Y + 0.5 * intRectangle.Height - 0.5 * StringSize.Height)
-        p.Graphics.DrawRectangle(intPen, R)
+        p.Graphics.DrawRectangle(intPen, intRectangle)
     End Sub
 
     Overrides Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs)
