@@ -192,18 +192,18 @@ Public Class BVButton
         ' Values match the CaptionButton enum (Close 0, Minimize 1, Maximize 2, Restore 3, Help 4)
         ' and the ScrollButton enum (Up 0, Down 1, Left 2, Right 3). A style not listed leaves
         ' OutStyle as it was passed in.
-        If InStyle = BtnStyle.TriangleDown Then OutStyle = 1
-        If InStyle = BtnStyle.TriangleUp Then OutStyle = 0
-        If InStyle = BtnStyle.TriangleLeft Then OutStyle = 2
-        If InStyle = BtnStyle.TriangleRight Then OutStyle = 3
-        If InStyle = BtnStyle.Min Then OutStyle = 0
-        If InStyle = BtnStyle.Max Then OutStyle = 3
+        If InStyle = BtnStyle.TriangleDown Then OutStyle = ScrollButton.Down
+        If InStyle = BtnStyle.TriangleUp Then OutStyle = ScrollButton.Up
+        If InStyle = BtnStyle.TriangleLeft Then OutStyle = ScrollButton.Left
+        If InStyle = BtnStyle.TriangleRight Then OutStyle = ScrollButton.Right
+        If InStyle = BtnStyle.Min Then OutStyle = ScrollButton.Min
+        If InStyle = BtnStyle.Max Then OutStyle = ScrollButton.Max
 
-        If InStyle = BtnStyle.Maximize Then OutStyle = 2
-        If InStyle = BtnStyle.Minimize Then OutStyle = 1
-        If InStyle = BtnStyle.Close Then OutStyle = 0
-        If InStyle = BtnStyle.Restore Then OutStyle = 3
-        If InStyle = BtnStyle.Help Then OutStyle = 4
+        If InStyle = BtnStyle.Maximize Then OutStyle = CaptionButton.Maximize
+        If InStyle = BtnStyle.Minimize Then OutStyle = CaptionButton.Minimize
+        If InStyle = BtnStyle.Close Then OutStyle = CaptionButton.Close
+        If InStyle = BtnStyle.Restore Then OutStyle = CaptionButton.Restore
+        If InStyle = BtnStyle.Help Then OutStyle = CaptionButton.Help
 
     End Sub
 
