@@ -192,18 +192,18 @@ Public Class BVButton
         ' Values match the CaptionButton enum (Close 0, Minimize 1, Maximize 2, Restore 3, Help 4)
         ' and the ScrollButton enum (Up 0, Down 1, Left 2, Right 3). A style not listed leaves
         ' OutStyle as it was passed in.
-        If InStyle = BtnStyle.TriangleDown Then OutStyle = 1
-        If InStyle = BtnStyle.TriangleUp Then OutStyle = 0
-        If InStyle = BtnStyle.TriangleLeft Then OutStyle = 2
-        If InStyle = BtnStyle.TriangleRight Then OutStyle = 3
-        If InStyle = BtnStyle.Min Then OutStyle = 0
-        If InStyle = BtnStyle.Max Then OutStyle = 3
+        If InStyle = BtnStyle.TriangleDown Then OutStyle = ScrollButton.Down
+        If InStyle = BtnStyle.TriangleUp Then OutStyle = ScrollButton.Up
+        If InStyle = BtnStyle.TriangleLeft Then OutStyle = ScrollButton.Left
+        If InStyle = BtnStyle.TriangleRight Then OutStyle = ScrollButton.Right
+        If InStyle = BtnStyle.Min Then OutStyle = ScrollButton.Min
+        If InStyle = BtnStyle.Max Then OutStyle = ScrollButton.Max
 
-        If InStyle = BtnStyle.Maximize Then OutStyle = 2
-        If InStyle = BtnStyle.Minimize Then OutStyle = 1
-        If InStyle = BtnStyle.Close Then OutStyle = 0
-        If InStyle = BtnStyle.Restore Then OutStyle = 3
-        If InStyle = BtnStyle.Help Then OutStyle = 4
+        If InStyle = BtnStyle.Maximize Then OutStyle = CaptionButton.Maximize
+        If InStyle = BtnStyle.Minimize Then OutStyle = CaptionButton.Minimize
+        If InStyle = BtnStyle.Close Then OutStyle = CaptionButton.Close
+        If InStyle = BtnStyle.Restore Then OutStyle = CaptionButton.Restore
+        If InStyle = BtnStyle.Help Then OutStyle = CaptionButton.Help
 
     End Sub
 
@@ -225,8 +225,8 @@ Public Class BVButton
 
 
     Public Sub Redraw(ByVal sender As Object, ByVal P As System.Windows.Forms.PaintEventArgs) Implements IGraphicsBase.Redraw
-        Dim tmpI As Integer
-        Dim tmpP As Point
+        Dim equivalence As Integer
+        Dim origin As Point
         Me.intbrush.Color = Me.BackColor
 
         ' When another control forwards its Paint here, drawing happens at this button's Location
@@ -240,7 +240,7 @@ Public Class BVButton
                 P.Graphics.FillRectangle(Me.intbrush, Me.Location.X, Me.Location.Y, Me.Width, Me.Height)
 
                 'dibujamos el botón
-                Me.RetrieveEquivalence(Me.intStyle, tmpI)
+                Me.RetrieveEquivalence(Me.intStyle, equivalence)
                 Me.Draw(P.Graphics, Me.Location, Me.intStyle, Me.intBtnState)
             End If
 
@@ -249,9 +249,9 @@ Public Class BVButton
             If Not Me.intIcon Is Nothing Then
                 P.Graphics.DrawImage(Me.intIcon, 0, 0)
             Else
-                tmpP = New Point(0, 0)
+                origin = New Point(0, 0)
                 P.Graphics.FillRectangle(Me.intbrush, 0, 0, Me.Width, Me.Height)
-                Me.Draw(P.Graphics, tmpP, Me.intStyle, Me.intBtnState)
+                Me.Draw(P.Graphics, origin, Me.intStyle, Me.intBtnState)
             End If
 
         End If

@@ -107,21 +107,19 @@ Imports CYSANEX.Core
 
     Friend ReadOnly Property DataRectangle() As Rectangle
         Get
-            Dim rect As New Rectangle(1, _
+            Return New Rectangle(1, _
                           Me.TopBorder, _
                             Me.DataWidth - 2, _
                              Me.Height - Me.TopBorder)
-            Return rect
         End Get
     End Property
 
     Friend ReadOnly Property ScreenRectangle() As Rectangle
         Get
-            Dim rect As New Rectangle(0, _
+            Return New Rectangle(0, _
                           0, _
                             Me.Width, _
                              Me.Height)
-            Return rect
         End Get
     End Property
 
@@ -468,8 +466,8 @@ End Class
     ''' </summary>
     Protected Overridable Sub Initialize(ByVal ParentControl As BVItmListBase, ByVal Description As String)
         intName = Description
-        b = New Rectangle(0, 0, ParentControl.Width, ParentControl.DefaultItemSize.Height)
-        intDefaultIcoSize = New Size(b.Height, b.Height)
+        intRectangle = New Rectangle(0, 0, ParentControl.Width, ParentControl.DefaultItemSize.Height)
+        intDefaultIcoSize = New Size(intRectangle.Height, intRectangle.Height)
     End Sub
 
     Public Overloads Property ParentGroup() As ItemGroup
@@ -483,7 +481,7 @@ End Class
 
     Public Overrides ReadOnly Property Height() As Int32
         Get
-            Return b.Height
+            Return intRectangle.Height
         End Get
     End Property
 
@@ -508,12 +506,11 @@ End Class
     End Property
 
     Protected Overridable Overloads Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs, ByVal left As Int32)
-        Dim rect As Rectangle = b
         Dim s As SizeF = p.Graphics.MeasureString(text, intFont)
         ' The text is centred vertically. For example, Y=20, height 16 and text height 13 give
         ' 20+8-6.5 = 21.5.
-        p.Graphics.DrawString(text, intFont, intBrushText, b.Left + left, CSng(b.Y + 0.5 * b.Height - 0.5 * s.Height))
-        p.Graphics.DrawRectangle(intPen, rect)
+        p.Graphics.DrawString(text, intFont, intBrushText, intRectangle.Left + left, CSng(intRectangle.Y + 0.5 * intRectangle.Height - 0.5 * s.Height))
+        p.Graphics.DrawRectangle(intPen, intRectangle)
     End Sub
 
     Protected Overridable Overloads Sub DrawImage(ByVal img As Image, ByVal p As PaintEventArgs, ByVal Loc As Point)
@@ -524,13 +521,13 @@ End Class
     Public Overrides Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs)
         ' The highlight follows mouse hover, not IsSelected.
         If intMouseIsOver Then
-            p.Graphics.FillRectangle(intBrushSelected, b)
+            p.Graphics.FillRectangle(intBrushSelected, intRectangle)
         End If
 
         If intImg Is Nothing Then
             DrawText(intName, p, 2)
         Else
-            DrawImage(intImg, p, New Point(2, b.Y))
+            DrawImage(intImg, p, New Point(2, intRectangle.Y))
             DrawText(intName, p, intDefaultIcoSize.Width + 2)
         End If
     End Sub
@@ -556,7 +553,7 @@ End Class
     ''' The control repaints only when the hover state changes, not on every mouse move.
     ''' </summary>
     Protected Sub On_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intParentControl.MouseMove
-        If b.Contains(e.X, e.Y) Then
+        If intRectangle.Contains(e.X, e.Y) Then
             If Not intMouseIsOver Then
                 intMouseIsOver = True
                 intParentControl.Refresh()
