@@ -1,5 +1,5 @@
 ''' <summary>
-''' Math jobs M1-M10 of issue 3: ComplexUndefinied, the BVMathFunctions helpers, BVStepUtil and
+''' The math library: ComplexUndefinied, the BVMathFunctions helpers, BVStepUtil and
 ''' BVStrMath.
 ''' </summary>
 Public Class MathFunctionsTests
@@ -27,7 +27,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M1_ComplexPartsOperatorsAndSetters()
+    Public Sub ComplexPartsOperatorsAndSetters()
         Dim z As ComplexUndefinied = C(3, 4)
         Assert.Equal(5.0, z.Module)
         Assert.Equal(0.927295, z.Angle, 6)
@@ -51,7 +51,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M2_ComplexTextParseAndConverter()
+    Public Sub ComplexTextParseAndConverter()
         Dim z As New ComplexUndefinied()
         Assert.True(z.Parse("3-j4")) : Near(z, 3, -4)
         Assert.True(z.Parse("3 + j4")) : Near(z, 3, 4)
@@ -65,7 +65,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M3_ComplexFunctions()
+    Public Sub ComplexFunctions()
         Dim z As ComplexUndefinied = C(1, 1)
         Near(BVMathFunctions.Add(z, z), 2, 2) : Near(BVMathFunctions.Sub(z, C(0, 1)), 1, 0)
         Near(BVMathFunctions.Product(z, z), 0, 2) : Near(BVMathFunctions.Division(C(0, 2), z), 1, 1)
@@ -89,7 +89,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M4_PolarAndAngleHelpers()
+    Public Sub PolarAndAngleHelpers()
         Dim p As ComplexPolar = BVMathFunctions.BinomicToPolar(-1, -1)
         Assert.Equal(System.Math.Sqrt(2), p.Modulo, 9) : Assert.Equal(5 * System.Math.PI / 4, p.Angulo, 9)
         Assert.Equal(-3 * System.Math.PI / 4, BVMathFunctions.Angle(-1, -1, False), 9)
@@ -104,7 +104,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M5_CalculusHelpers()
+    Public Sub CalculusHelpers()
         Dim f As New Square
         Assert.Equal(6, BVMathFunctions.Derivade(3, 0.1, f), 9)
         Assert.Equal(8 / 3, BVMathFunctions.Integral(2, 0, 1000, f), 4)
@@ -117,7 +117,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M6_FactorialGammaCombinatory()
+    Public Sub FactorialGammaCombinatory()
         Dim m As New BVMathFunctions
         Assert.Equal(120.0, m.Factorial(5))
         Assert.Equal(System.Math.Log(24), m.GammaLn(5), 6)
@@ -126,7 +126,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M7_GaussJordanSolvesAndInverts()
+    Public Sub GaussJordanSolvesAndInverts()
         ' x + 3y = 5, 2x + y = 5; the largest pivot is off the diagonal, so rows are swapped.
         Dim a(,) As Double = {{1, 3}, {2, 1}}
         Dim b()() As Double = {New Double() {5}, New Double() {5}}
@@ -139,7 +139,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M8_RoundingAndScaleHelpers()
+    Public Sub RoundingAndScaleHelpers()
         Assert.Equal(1230.0, BVMathFunctions.RoundNumber(1234.5, 2))
         Assert.Equal(0.012, BVMathFunctions.RoundNumber(0.01234, 2), 12)
         Assert.Equal(1.23, BVMathFunctions.Decimales(1.239, 2), 12)
@@ -156,7 +156,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M9_StepUpDownHelpers()
+    Public Sub StepUpDownHelpers()
         Assert.Equal(135.0F, BVStepUtil.UpDown45Degrees(100, True)) : Assert.Equal(-135.0F, BVStepUtil.UpDown45Degrees(-100, False))
         Assert.Equal(10.0F, BVStepUtil.IncPosToFromNegExp(5, True, 0.001)) : Assert.Equal(-2.0F, BVStepUtil.IncPosToFromNegExp(-5, True, 0.001))
         Assert.Equal(-0.001, BVStepUtil.IncPosToFromNegExp(0, False, 0.001), 6)
@@ -173,7 +173,7 @@ Public Class MathFunctionsTests
     End Sub
 
     <Fact>
-    Public Sub M10_EngineeringNotation()
+    Public Sub EngineeringNotation()
         Assert.Equal(0.0000047, BVStrMath.DecodeMultiplos("4,7u"), 10)
         Assert.Equal(1500.0F, BVStrMath.DecodeMultiplos("1.5k")) : Assert.False(BVStrMath.Error)
         Assert.Equal(-1.0F, BVStrMath.DecodeMultiplos("abc")) : Assert.True(BVStrMath.Error)

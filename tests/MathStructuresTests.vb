@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-' Math jobs M11-M18: ranges and areas, regions, grid, parameters, singularities, points.
+' The math library's structures: ranges and areas, regions, grid, parameters, singularities, points.
 ' Round trips go through SerializableBlock.Serialize and DeSerialize.
 Public Class MathStructuresTests
 
@@ -16,7 +16,7 @@ Public Class MathStructuresTests
         Return SerializableBlock.DeSerialize(SerializableBlock.Serialize(o))
     End Function
 
-    <Fact> Public Sub M11_RangesAreasAndConverters()
+    <Fact> Public Sub RangesAreasAndConverters()
         Dim r As New Range("(1k;2,5k)")
         Assert.Equal(1000, r.Min) : Assert.Equal(2500, r.Max) : Assert.Equal(1750, r.Center)
         Assert.True(r = New Range(r.Expresion)) : Assert.True(New Range(-123, 45678) = New Range(New Range(-123, 45678).Expresion))
@@ -38,14 +38,14 @@ Public Class MathStructuresTests
         Assert.Equal("(1; 2) : (3; 4)", afc.ConvertToString(afc.ConvertFrom("(1;2) : (3;4)")))
     End Sub
 
-    <Fact> Public Sub M12_RealRegionExcludesItsLimits()
+    <Fact> Public Sub RealRegionExcludesItsLimits()
         Dim g As New RealRegion(New RangeF(0, 1))
         Assert.True(g.IsInTo(New ComplexUndefinied(0.5, 9)))
         Assert.False(g.IsInTo(1.0)) : Assert.True(g.IsAtLimit(New ComplexUndefinied(1, 9)))
         Assert.False(g.IsAtLimit(New ComplexUndefinied(0.5, 0)))
     End Sub
 
-    <Fact> Public Sub M13_GridSnapsToItsSpacing()
+    <Fact> Public Sub GridSnapsToItsSpacing()
         Dim g As New GridBase(0.01!, 0.01!)
         Assert.Equal(1.23!, g.ConvertX(1.2345!), 5) : Assert.Equal(-4.56!, g.ConvertY(-4.5678!), 5)
         Assert.Equal(123.45!, g.ConvertX(123.45!), 3) : Assert.Equal(1.23!, g.ConvertX(1.23!), 5)
@@ -55,7 +55,7 @@ Public Class MathStructuresTests
         Assert.Equal(10.0!, g.ConvertX(12.3!)) : Assert.Equal(1230.0!, g.ConvertY(1234))
     End Sub
 
-    <Fact> Public Sub M14_ParametersNamesEventsAndSerialization()
+    <Fact> Public Sub ParametersNamesEventsAndSerialization()
         Dim p1 As New Parameter, p2 As New Parameter, rp As New RealParameter
         Assert.Equal("P" & (CInt(Mid(p1.Name, 2)) + 1), p2.Name)
         Assert.Equal("Parameters." & p1.Name, p1.FullName)
@@ -76,7 +76,7 @@ Public Class MathStructuresTests
         Assert.Equal(rp.Name, rq.Name) : Assert.Equal(2.5!, rq.Value)
     End Sub
 
-    <Fact> Public Sub M15_SingularitiesConjugatesIconsAndSerialization()
+    <Fact> Public Sub SingularitiesConjugatesIconsAndSerialization()
         Dim s1 As New Singularity(1!, 2!, 2, True), s2 As New Singularity
         Dim z As New Singularity(0!, 0!, 1, False)
         Assert.Equal(SingType.Zero, z.SingularitieType) : Assert.True(z.IsAtOrigin)
@@ -99,7 +99,7 @@ Public Class MathStructuresTests
         Assert.True(q.Value = s1.Value) : Assert.True(q.Conjugate.Value = s2.Value)
     End Sub
 
-    <Fact> Public Sub M16_LaplaceToolsCompares()
+    <Fact> Public Sub LaplaceToolsCompares()
         Dim t As New LaplaceTools, a As New Singularity(1!, 2!), b As New Singularity(1!, -2!)
         Assert.True(t.IsConjugate(a, b)) : Assert.False(t.IsEqual(a, b))
         Assert.True(t.IsEqual(a, a.Clone))
@@ -113,7 +113,7 @@ Public Class MathStructuresTests
         Assert.True(t.CompareRange(New Singularity(1.2!, 2!), a))
     End Sub
 
-    <Fact> Public Sub M17_PointsFromEveryForm()
+    <Fact> Public Sub PointsFromEveryForm()
         Dim p As New PointC(New ComplexPolar(5, System.Math.Atan2(4, 3)), 7)
         Assert.Equal(3.0, p.Real, 6) : Assert.Equal(4.0, p.Imaginary, 6) : Assert.Equal(7.0, p.Abscissa)
         Dim b As New PointC(New ComplexBinomical(3, 4), 1)
@@ -121,7 +121,7 @@ Public Class MathStructuresTests
         Assert.Equal(4.0, New PointC3D(1, 2, 3, 4).W.Imaginary)
     End Sub
 
-    <Fact> Public Sub M18_RealMainVariableFromTheAttribute()
+    <Fact> Public Sub RealMainVariableFromTheAttribute()
         Assert.Equal(VariableMain.Imaginary, RealVariableIsMainAttribute.IsRealMain(New Marked))
         Assert.Equal(VariableMain.UnKnown, RealVariableIsMainAttribute.IsRealMain(New Unmarked))
         Assert.Equal(VariableMain.UnKnown, RealVariableIsMainAttribute.IsRealMain("x"))
