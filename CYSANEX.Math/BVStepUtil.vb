@@ -29,11 +29,11 @@ Public Class BVStepUtil
         'Si es distinto de 0 realiza redondeo 
         'Primer redondea para bajarlos a la cota más próxima 
         'después suma 45 para subirlo un paso
-        UpDown45Degrees = (CLng(Valor) \ 45) * 45
+        UpDown45Degrees = (CLng(Valor) \ Step45Degrees) * Step45Degrees
         If blnUp Then
-            UpDown45Degrees += +45
+            UpDown45Degrees += +Step45Degrees
         Else
-            UpDown45Degrees += -45
+            UpDown45Degrees += -Step45Degrees
         End If
     End Function
 
