@@ -72,15 +72,15 @@ Public Class BVStepUtil
         ' incrementing -0.1 returns -IncExp(0.1, False).
         If Valor > 0 Then
             If blnInc Then
-                IncPosOrNegExp = CSng(IncExp(Vaux, True))
+                IncPosOrNegExp = IncExp(Vaux, True)
             Else
-                IncPosOrNegExp = CSng(IncExp(Vaux, False))
+                IncPosOrNegExp = IncExp(Vaux, False)
             End If
         Else
             If blnInc Then
-                IncPosOrNegExp = -CSng(IncExp(Vaux, False))
+                IncPosOrNegExp = -IncExp(Vaux, False)
             Else
-                IncPosOrNegExp = -CSng(IncExp(Vaux, True))
+                IncPosOrNegExp = -IncExp(Vaux, True)
             End If
         End If
     End Function
@@ -386,7 +386,7 @@ Public Class BVStepUtil
             'Ej: 4200000 
             intDecimos = CSng(10 ^ (Int(intOrder)))  '     1000000 --
             'Para que valor obten algo con lo que pasemos  
-            intOctavas = CSng((Int(Valor * 10 / intDecimos) / 10))
+            intOctavas = Int(Valor * 10 / intDecimos) / 10
             ' Example: 4200000 has decade 1000000 and intOctavas 4.2, which is at least 2, so the
             ' result is 5000000. From 5 upward the result is the next decade.
             If intOctavas >= 5 Then          '4,2  se pasa a 0,5 
@@ -403,7 +403,7 @@ Public Class BVStepUtil
             'Si es abajo 
             intDecimos = CSng((10 ^ (Int(intOrder)))) '     1000000 --- 
             ' 3.000.000,para que valor obten algo con lo que pasemos 
-            intOctavas = CSng((Int(Valor * 10 / intDecimos) / 10))
+            intOctavas = Int(Valor * 10 / intDecimos) / 10
             ' Example: 3000000 gives intOctavas 3, so the result is 2000000. 2000000 gives
             ' 1000000, and 1000000 gives 500000.
             If intOctavas <= 1 Then         '0,9 se pasa a 400000 

@@ -328,7 +328,7 @@ Public Structure ComplexUndefinied
     End Function
     Public Function GetConjugated() As ComplexUndefinied
         If intETypeOfComplex = ETypeOfComplex.Polar Then Return New ComplexUndefinied(New CYSANEX.Math.ComplexPolar(intX, -intY))
-        Return New ComplexUndefinied(intX, -CDbl(intY))
+        Return New ComplexUndefinied(intX, -intY)
     End Function
     ''' <summary>
     ''' Compares the raw stored pair. A rectangular and a polar value of the same number are
@@ -346,7 +346,7 @@ Public Structure ComplexUndefinied
     ''' Also compares raw fields, without checking that both values share a form.
     ''' </summary>
     Public Function IsConjugate(ByVal A As ComplexUndefinied) As Boolean
-        If A.intX = Me.intX And A.intY = -(CDbl(Me.intY)) Then
+        If A.intX = Me.intX And A.intY = -Me.intY Then
             Return True
         Else
             Return False
@@ -414,13 +414,13 @@ Public Structure ComplexUndefinied
         Return -(R - Z)
     End Operator
     Public Overloads Shared Operator -(ByVal R As Double, ByVal Z As ComplexUndefinied) As ComplexUndefinied
-        Return New ComplexUndefinied(R - Z.Real, -(CDbl(Z.Imaginary)))
+        Return New ComplexUndefinied(R - Z.Real, -Z.Imaginary)
     End Operator
     Public Overloads Shared Operator -(ByVal Z1 As ComplexUndefinied, ByVal Z2 As ComplexUndefinied) As ComplexUndefinied
         Return New ComplexUndefinied(Z1.Real - Z2.Real, Z1.Imaginary - Z2.Imaginary)
     End Operator
     Public Overloads Shared Operator -(ByVal Z As ComplexUndefinied) As ComplexUndefinied
-        Return New ComplexUndefinied(-(CDbl(Z.Real)), -(CDbl(Z.Imaginary)))
+        Return New ComplexUndefinied(-Z.Real, -Z.Imaginary)
     End Operator
     Public Overloads Shared Operator *(ByVal R As Double, ByVal Z As ComplexUndefinied) As ComplexUndefinied
         Return New CYSANEX.Math.ComplexUndefinied(R * Z.Real, R * Z.Imaginary)

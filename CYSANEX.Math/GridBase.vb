@@ -57,8 +57,8 @@ Public Class GridBase
 
     Public Sub New(ByVal RangeX As Single, ByVal RangeY As Single, ByVal Factor As Single)
         ' Example: a range of 10 with Factor 100 gives a spacing of 0.1.
-        dx = CSng(RangeX / Factor)
-        dy = CSng(RangeY / Factor)
+        dx = RangeX / Factor
+        dy = RangeY / Factor
         Initialize()
     End Sub
 
