@@ -124,8 +124,7 @@ Public Structure Area
     ''' (10, 20). Its size is each range's dx.
     ''' </summary>
     Public Function ToRectangle() As System.Drawing.Rectangle
-        Dim r As System.Drawing.Rectangle = New System.Drawing.Rectangle(Me.Xr.Min, Me.Yr.Min, Me.Xr.dx, Me.Yr.dx)
-        Return r
+        Return New System.Drawing.Rectangle(Me.Xr.Min, Me.Yr.Min, Me.Xr.dx, Me.Yr.dx)
     End Function
 
 

@@ -97,8 +97,7 @@ Public Structure Areaf
     ''' matches the colon Parse splits on.
     ''' </summary>
     Public Overloads Function ToString(ByVal EncodeMultiplos As Boolean, ByVal returnParentesis As Boolean) As String
-        Dim str As String = Me.Xr.ToString(EncodeMultiplos, returnParentesis) & " : " & Me.Yr.ToString(EncodeMultiplos, returnParentesis)
-        Return str
+        Return Me.Xr.ToString(EncodeMultiplos, returnParentesis) & " : " & Me.Yr.ToString(EncodeMultiplos, returnParentesis)
     End Function
     ''' <summary>
     ''' Override string converter
@@ -131,8 +130,7 @@ Public Structure Areaf
     ''' (1.5, 2.5). Its size is each range's dx.
     ''' </summary>
     Public Function ToRectangleF() As System.Drawing.RectangleF
-        Dim r As System.Drawing.RectangleF = New System.Drawing.RectangleF(Me.Xr.Min, Me.Yr.Min, Me.Xr.dx, Me.Yr.dx)
-        Return r
+        Return New System.Drawing.RectangleF(Me.Xr.Min, Me.Yr.Min, Me.Xr.dx, Me.Yr.dx)
     End Function
 
 
