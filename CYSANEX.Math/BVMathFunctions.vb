@@ -438,7 +438,7 @@ Public NotInheritable Class BVMathFunctions
     ''' Highest index of the factorial table filled so far for this instance. Factorial reads and
     ''' advances it.
     ''' </summary>
-    Private contadorVB_GammaLn As Integer
+    Private contadorFactorial As Integer
 #End Region
 
 
@@ -556,9 +556,9 @@ Public NotInheritable Class BVMathFunctions
             If factTable.Length <= 32 Then ReDim Preserve factTable(32)
             ' Fills only the entries between the last computed index and n. Because the counter
             ' starts at 0, entries 1 to 4 are recomputed once with the same values.
-            While contadorVB_GammaLn < n
-                contadorVB_GammaLn = contadorVB_GammaLn + 1
-                factTable(contadorVB_GammaLn) = factTable(contadorVB_GammaLn - 1) * contadorVB_GammaLn
+            While contadorFactorial < n
+                contadorFactorial = contadorFactorial + 1
+                factTable(contadorFactorial) = factTable(contadorFactorial - 1) * contadorFactorial
             End While
             Factorial = factTable(n)
         End If
@@ -1758,12 +1758,12 @@ Public NotInheritable Class BVMathFunctions
     End Function
 
     Public Shared Function RoundMoreClose(ByVal Value As Double, ByVal NumberDigits As Integer) As Double
-        Dim Xtmp As Double, localOrder As Double, DblAtan As Double
-        DblAtan = System.Math.Abs(Value)
-        localOrder = Order(DblAtan)
+        Dim Xtmp As Double, localOrder As Double, DblAbs As Double
+        DblAbs = System.Math.Abs(Value)
+        localOrder = Order(DblAbs)
         ' NumberDigits multiplies the decade exponent. 4567 with NumberDigits = 1 divides by 10^3,
         ' truncates to 4 and returns 4000.
-        Xtmp = DblAtan / System.Math.Pow(10, localOrder * NumberDigits)
+        Xtmp = DblAbs / System.Math.Pow(10, localOrder * NumberDigits)
         Xtmp = Int(Xtmp)
         RoundMoreClose = Xtmp * System.Math.Pow(10, (localOrder * NumberDigits))
         If Value < 0 Then

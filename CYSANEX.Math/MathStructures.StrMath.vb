@@ -151,7 +151,7 @@ End Enum
    ''' -18, and from 15 upward, it falls back to an exponent form.
    ''' </summary>
    Public Shared Function Multiplos(ByVal Valor As Double, ByVal CifrasSign As Integer, ByVal TypeOfCifres As TypeOfDecimales) As String
-      Dim num, num2, SigNum As Double
+      Dim Scale, num2, SigNum As Double
       Dim OrdenMag As Single
       Dim IntTmp As String
 
@@ -165,44 +165,44 @@ End Enum
          SigNum = BVMathFunctions.RoundNumber(System.Math.Abs(Valor), CifrasSign)
       End If
 
-      ' num is 10^CifrasSign, so Int(x*num)/num keeps CifrasSign decimals of the prefixed value,
+      ' Scale is 10^CifrasSign, so Int(x*Scale)/Scale keeps CifrasSign decimals of the prefixed value,
       ' and whole units when CifrasSign is 0 or less. Example in the kilo band: 12345 with
       ' CifrasSign 2 gives Int(1234.5)/100 = 12.34, written "12.34K".
       If CifrasSign > 0 Then
-         num = (10 ^ CifrasSign)
-         num2 = num / 10
+         Scale = (10 ^ CifrasSign)
+         num2 = Scale / 10
       Else
          num2 = 1000
-         num = 1
+         Scale = 1
       End If
 
       If SigNum < 1 Then
          If OrdenMag < -18 Then
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 10 ^ (-OrdenMag))) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 10 ^ (-OrdenMag))) / Scale
             Multiplos = IntTmp & "E" & OrdenMag
 
          ElseIf OrdenMag < -15 Then 'Atto
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+18)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 1.0E+18)) / Scale
             Multiplos = IntTmp & "a"
 
          ElseIf OrdenMag < -12 Then 'Femto
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+15)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 1.0E+15)) / Scale
             Multiplos = IntTmp & "f"
 
          ElseIf OrdenMag < -9 Then 'Pico
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+12)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 1.0E+12)) / Scale
             Multiplos = IntTmp & "p"
 
          ElseIf OrdenMag < -6 Then 'Nano 
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1.0E+9!)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 1.0E+9!)) / Scale
             Multiplos = IntTmp & "n"
 
          ElseIf OrdenMag < -3 Then   'Micro 
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1000000!)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 1000000!)) / Scale
             Multiplos = IntTmp & "u"
 
          ElseIf OrdenMag < 0 Then   'mili
-            IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 1000!)) / num
+            IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 1000!)) / Scale
             Multiplos = IntTmp & "m"
 
          Else
@@ -212,32 +212,32 @@ End Enum
 
       ElseIf OrdenMag < 3 Then
          If CifrasSign > 0 Then 
-            IntTmp = Int(CDec(SigNum * num)) / num
+            IntTmp = Int(CDec(SigNum * Scale)) / Scale
          Else
             IntTmp = SigNum * 10 / 10
          End If
             Multiplos = IntTmp
       ElseIf OrdenMag < 6 Then 'kilo
-         IntTmp = Int(CDec(SigNum * num / 1000!)) / num
+         IntTmp = Int(CDec(SigNum * Scale / 1000!)) / Scale
          Multiplos = IntTmp & "K"
 
       ElseIf OrdenMag < 9 Then ' Mega
-         IntTmp = Int(CDec(SigNum * num / 1000000!)) / num
+         IntTmp = Int(CDec(SigNum * Scale / 1000000!)) / Scale
          Multiplos = IntTmp & "M"
 
       ElseIf OrdenMag < 12 Then 'giga
-         IntTmp = Int(CDec(SigNum * num / 1.0E+9!)) / num
+         IntTmp = Int(CDec(SigNum * Scale / 1.0E+9!)) / Scale
          Multiplos = IntTmp & "G"
 
       ElseIf OrdenMag < 15 Then 'Tera
-         IntTmp = Int(CDec(SigNum * num / 1.0E+12)) / num
+         IntTmp = Int(CDec(SigNum * Scale / 1.0E+12)) / Scale
          Multiplos = IntTmp & "T"
 
       Else
 
-         ' The mantissa is an integer scaled by num, so the exponent is lowered by CifrasSign to
+         ' The mantissa is an integer times Scale, so the exponent is lowered by CifrasSign to
          ' keep the value. "-" binds before "&", so the exponent is computed, not concatenated.
-         IntTmp = Int(CDec(System.Math.Abs(SigNum) * num * 10 ^ (-OrdenMag)))
+         IntTmp = Int(CDec(System.Math.Abs(SigNum) * Scale * 10 ^ (-OrdenMag)))
          Multiplos = IntTmp & "E+" & OrdenMag - CifrasSign
 
       End If
