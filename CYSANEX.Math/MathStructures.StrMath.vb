@@ -4,7 +4,7 @@ Public Enum ETypeOfComplex
 End Enum
 
     Public Enum ComplexTarget
-        Real = ETypeOfComplex.Binomical
+        Real = 0
         Imaginary = 1
         [Module]
         Phase
