@@ -229,8 +229,7 @@ Public Class RangeConverter
     If destinationType Is GetType(String) Then
       ' Writes Expresion, the "(min;max)" form that Parse reads back.
       If TypeOf value Is Range Then Return CType(value, Range).Expresion
-      Dim Rng_ As RangeF = CType(value, RangeF)
-      Return Rng_.Expresion
+      Return CType(value, RangeF).Expresion
     Else
       Return MyBase.ConvertTo(context, culture, value, destinationType)
     End If
